@@ -1,0 +1,268 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class S01F_DKL_PhieuXuatKho
+    Inherits sys_InheritsForm.Template_4
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(S01F_DKL_PhieuXuatKho))
+        Me.btnNhan = New System.Windows.Forms.Button()
+        Me.btnBoQua = New System.Windows.Forms.Button()
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.dtpDenNgay = New sg_Controls.sg_DateTimePicker()
+        Me.dtpTuNgay = New sg_Controls.sg_DateTimePicker()
+        Me.cboMaNV = New sg_Controls.sg_ComboTwoCol()
+        Me.txtMaPhieu = New sg_Controls.sg_TextBox()
+        Me.cboNhomHang = New sg_Controls.sg_ComboTwoCol()
+        Me.cboMaHang = New sg_Controls.sg_ComboTwoCol()
+        Me.cboMaKho = New sg_Controls.sg_ComboTwoCol()
+        Me.SuspendLayout()
+        '
+        'btnF1
+        '
+        Me.btnF1.Location = New System.Drawing.Point(397, -1)
+        Me.btnF1.TabIndex = 10
+        '
+        'btnF11
+        '
+        Me.btnF11.Location = New System.Drawing.Point(375, -1)
+        Me.btnF11.TabIndex = 11
+        '
+        'btnESC
+        '
+        Me.btnESC.Location = New System.Drawing.Point(343, 273)
+        Me.btnESC.Size = New System.Drawing.Size(65, 25)
+        Me.btnESC.TabIndex = 9
+        Me.btnESC.Visible = False
+        '
+        'btnNhan
+        '
+        Me.btnNhan.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnNhan.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnNhan.Image = CType(resources.GetObject("btnNhan.Image"), System.Drawing.Image)
+        Me.btnNhan.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.btnNhan.Location = New System.Drawing.Point(13, 273)
+        Me.btnNhan.Margin = New System.Windows.Forms.Padding(4)
+        Me.btnNhan.Name = "btnNhan"
+        Me.btnNhan.Size = New System.Drawing.Size(64, 25)
+        Me.btnNhan.TabIndex = 7
+        Me.btnNhan.Tag = "s"
+        Me.btnNhan.Text = "Nhận"
+        Me.btnNhan.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.ToolTip1.SetToolTip(Me.btnNhan, "Ctrl+N")
+        Me.btnNhan.UseVisualStyleBackColor = True
+        '
+        'btnBoQua
+        '
+        Me.btnBoQua.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnBoQua.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btnBoQua.Image = CType(resources.GetObject("btnBoQua.Image"), System.Drawing.Image)
+        Me.btnBoQua.ImageAlign = System.Drawing.ContentAlignment.MiddleLeft
+        Me.btnBoQua.Location = New System.Drawing.Point(78, 273)
+        Me.btnBoQua.Margin = New System.Windows.Forms.Padding(4)
+        Me.btnBoQua.Name = "btnBoQua"
+        Me.btnBoQua.Size = New System.Drawing.Size(64, 25)
+        Me.btnBoQua.TabIndex = 8
+        Me.btnBoQua.Tag = "s"
+        Me.btnBoQua.Text = "Bỏ qua"
+        Me.btnBoQua.TextAlign = System.Drawing.ContentAlignment.MiddleRight
+        Me.ToolTip1.SetToolTip(Me.btnBoQua, "Esc")
+        Me.btnBoQua.UseVisualStyleBackColor = True
+        '
+        'dtpDenNgay
+        '
+        Me.dtpDenNgay.aaAcceptNextControl = True
+        Me.dtpDenNgay.aaBorderLine = False
+        Me.dtpDenNgay.aaForeColorLabel = System.Drawing.Color.Black
+        Me.dtpDenNgay.aaLabel = "Đến ngày"
+        Me.dtpDenNgay.aaLabelWidth = 100
+        Me.dtpDenNgay.aaValue = New Date(1900, 1, 1, 0, 0, 0, 0)
+        Me.dtpDenNgay.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.dtpDenNgay.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.dtpDenNgay.Location = New System.Drawing.Point(13, 35)
+        Me.dtpDenNgay.Name = "dtpDenNgay"
+        Me.dtpDenNgay.Size = New System.Drawing.Size(238, 24)
+        Me.dtpDenNgay.TabIndex = 1
+        '
+        'dtpTuNgay
+        '
+        Me.dtpTuNgay.aaAcceptNextControl = True
+        Me.dtpTuNgay.aaBorderLine = False
+        Me.dtpTuNgay.aaForeColorLabel = System.Drawing.Color.Black
+        Me.dtpTuNgay.aaLabel = "Từ ngày"
+        Me.dtpTuNgay.aaLabelWidth = 100
+        Me.dtpTuNgay.aaValue = New Date(1900, 1, 1, 0, 0, 0, 0)
+        Me.dtpTuNgay.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.dtpTuNgay.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.dtpTuNgay.Location = New System.Drawing.Point(13, 12)
+        Me.dtpTuNgay.Name = "dtpTuNgay"
+        Me.dtpTuNgay.Size = New System.Drawing.Size(238, 24)
+        Me.dtpTuNgay.TabIndex = 0
+        '
+        'cboMaNV
+        '
+        Me.cboMaNV.aaAcceptNextControl = True
+        Me.cboMaNV.aaBorderLine = False
+        Me.cboMaNV.aaCodeWidth = 100
+        Me.cboMaNV.aaForeColorLabel = System.Drawing.Color.Black
+        Me.cboMaNV.aaLabel = "NV lập phiếu"
+        Me.cboMaNV.aaLabelWidth = 100
+        Me.cboMaNV.aaMaxDropDownItems = 4
+        Me.cboMaNV.aaSelectIndex = -1
+        Me.cboMaNV.aaValueCode = ""
+        Me.cboMaNV.aaValueName = ""
+        Me.cboMaNV.aaVisibleAddNew = False
+        Me.cboMaNV.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.cboMaNV.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cboMaNV.Location = New System.Drawing.Point(13, 81)
+        Me.cboMaNV.Name = "cboMaNV"
+        Me.cboMaNV.Size = New System.Drawing.Size(387, 24)
+        Me.cboMaNV.TabIndex = 3
+        '
+        'txtMaPhieu
+        '
+        Me.txtMaPhieu.aaAcceptNextControl = True
+        Me.txtMaPhieu.aaBorderLine = False
+        Me.txtMaPhieu.aaCustomFormat = "##,##0.########"
+        Me.txtMaPhieu.aaDecimalPoint = False
+        Me.txtMaPhieu.aaFontText = New System.Drawing.Font("Arial", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtMaPhieu.aaForeColor = System.Drawing.SystemColors.WindowText
+        Me.txtMaPhieu.aaForeColorLabel = System.Drawing.Color.Black
+        Me.txtMaPhieu.aaFormatThousands = False
+        Me.txtMaPhieu.aaLabel = "Mã phiếu"
+        Me.txtMaPhieu.aaLabelSize = 10
+        Me.txtMaPhieu.aaLabelWidth = 100
+        Me.txtMaPhieu.aaMultiline = False
+        Me.txtMaPhieu.aaOnlyNumber = False
+        Me.txtMaPhieu.aaReadOnly = False
+        Me.txtMaPhieu.aaSelectAllFocus = True
+        Me.txtMaPhieu.aaText = ""
+        Me.txtMaPhieu.aaTextAlign = System.Windows.Forms.HorizontalAlignment.Left
+        Me.txtMaPhieu.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.txtMaPhieu.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.txtMaPhieu.Location = New System.Drawing.Point(13, 58)
+        Me.txtMaPhieu.Name = "txtMaPhieu"
+        Me.txtMaPhieu.Size = New System.Drawing.Size(238, 24)
+        Me.txtMaPhieu.TabIndex = 2
+        '
+        'cboNhomHang
+        '
+        Me.cboNhomHang.aaAcceptNextControl = True
+        Me.cboNhomHang.aaBorderLine = False
+        Me.cboNhomHang.aaCodeWidth = 100
+        Me.cboNhomHang.aaForeColorLabel = System.Drawing.Color.Black
+        Me.cboNhomHang.aaLabel = "Nhóm hàng"
+        Me.cboNhomHang.aaLabelWidth = 100
+        Me.cboNhomHang.aaMaxDropDownItems = 4
+        Me.cboNhomHang.aaSelectIndex = -1
+        Me.cboNhomHang.aaValueCode = ""
+        Me.cboNhomHang.aaValueName = ""
+        Me.cboNhomHang.aaVisibleAddNew = False
+        Me.cboNhomHang.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.cboNhomHang.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cboNhomHang.Location = New System.Drawing.Point(13, 127)
+        Me.cboNhomHang.Name = "cboNhomHang"
+        Me.cboNhomHang.Size = New System.Drawing.Size(387, 24)
+        Me.cboNhomHang.TabIndex = 5
+        '
+        'cboMaHang
+        '
+        Me.cboMaHang.aaAcceptNextControl = True
+        Me.cboMaHang.aaBorderLine = False
+        Me.cboMaHang.aaCodeWidth = 100
+        Me.cboMaHang.aaForeColorLabel = System.Drawing.Color.Black
+        Me.cboMaHang.aaLabel = "Hàng hoá"
+        Me.cboMaHang.aaLabelWidth = 100
+        Me.cboMaHang.aaMaxDropDownItems = 4
+        Me.cboMaHang.aaSelectIndex = -1
+        Me.cboMaHang.aaValueCode = ""
+        Me.cboMaHang.aaValueName = ""
+        Me.cboMaHang.aaVisibleAddNew = False
+        Me.cboMaHang.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.cboMaHang.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cboMaHang.Location = New System.Drawing.Point(13, 150)
+        Me.cboMaHang.Name = "cboMaHang"
+        Me.cboMaHang.Size = New System.Drawing.Size(387, 24)
+        Me.cboMaHang.TabIndex = 6
+        '
+        'cboMaKho
+        '
+        Me.cboMaKho.aaAcceptNextControl = True
+        Me.cboMaKho.aaBorderLine = False
+        Me.cboMaKho.aaCodeWidth = 100
+        Me.cboMaKho.aaForeColorLabel = System.Drawing.Color.Black
+        Me.cboMaKho.aaLabel = "Kho nhập"
+        Me.cboMaKho.aaLabelWidth = 100
+        Me.cboMaKho.aaMaxDropDownItems = 4
+        Me.cboMaKho.aaSelectIndex = -1
+        Me.cboMaKho.aaValueCode = ""
+        Me.cboMaKho.aaValueName = ""
+        Me.cboMaKho.aaVisibleAddNew = False
+        Me.cboMaKho.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.cboMaKho.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.cboMaKho.Location = New System.Drawing.Point(13, 104)
+        Me.cboMaKho.Name = "cboMaKho"
+        Me.cboMaKho.Size = New System.Drawing.Size(387, 24)
+        Me.cboMaKho.TabIndex = 4
+        '
+        'S01F_DKL_PhieuXuatKho
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 16.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(421, 306)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.cboNhomHang)
+        Me.Controls.Add(Me.cboMaHang)
+        Me.Controls.Add(Me.cboMaKho)
+        Me.Controls.Add(Me.txtMaPhieu)
+        Me.Controls.Add(Me.cboMaNV)
+        Me.Controls.Add(Me.dtpDenNgay)
+        Me.Controls.Add(Me.dtpTuNgay)
+        Me.Controls.Add(Me.btnBoQua)
+        Me.Controls.Add(Me.btnNhan)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "S01F_DKL_PhieuXuatKho"
+        Me.Text = "DIEU KIEN LOC PHIEU XUAT KHO"
+        Me.Controls.SetChildIndex(Me.btnF1, 0)
+        Me.Controls.SetChildIndex(Me.btnF11, 0)
+        Me.Controls.SetChildIndex(Me.btnESC, 0)
+        Me.Controls.SetChildIndex(Me.btnNhan, 0)
+        Me.Controls.SetChildIndex(Me.btnBoQua, 0)
+        Me.Controls.SetChildIndex(Me.dtpTuNgay, 0)
+        Me.Controls.SetChildIndex(Me.dtpDenNgay, 0)
+        Me.Controls.SetChildIndex(Me.cboMaNV, 0)
+        Me.Controls.SetChildIndex(Me.txtMaPhieu, 0)
+        Me.Controls.SetChildIndex(Me.cboMaKho, 0)
+        Me.Controls.SetChildIndex(Me.cboMaHang, 0)
+        Me.Controls.SetChildIndex(Me.cboNhomHang, 0)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Public WithEvents btnNhan As System.Windows.Forms.Button
+    Public WithEvents btnBoQua As System.Windows.Forms.Button
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents dtpDenNgay As sg_Controls.sg_DateTimePicker
+    Friend WithEvents dtpTuNgay As sg_Controls.sg_DateTimePicker
+    Friend WithEvents cboMaNV As sg_Controls.sg_ComboTwoCol
+    Friend WithEvents txtMaPhieu As sg_Controls.sg_TextBox
+    Friend WithEvents cboNhomHang As sg_Controls.sg_ComboTwoCol
+    Friend WithEvents cboMaHang As sg_Controls.sg_ComboTwoCol
+    Friend WithEvents cboMaKho As sg_Controls.sg_ComboTwoCol
+End Class
