@@ -124,6 +124,21 @@ Namespace C1.Win.C1FlexGrid
             AddBlankRow()
         End Sub
 
+        ''' <summary>Mono remakes the columns when the handle is made: the layout set before is kept.</summary>
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            Dim saved As List(Of DataGridViewColumn) = Columns.Cast(Of DataGridViewColumn).Select(Function(c) CType(c.Clone, DataGridViewColumn)).ToList
+            MyBase.OnHandleCreated(e)
+            For Each c As DataGridViewColumn In saved
+                If Not Columns.Contains(c.Name) Then Continue For
+                Dim n As DataGridViewColumn = Columns(c.Name)
+                n.HeaderText = c.HeaderText
+                n.Tag = c.Tag
+                n.Width = c.Width
+                n.Visible = c.Visible
+                n.DisplayIndex = Math.Min(c.DisplayIndex, ColumnCount - 1)
+            Next
+        End Sub
+
         Protected Overrides Sub OnEnter(ByVal e As EventArgs)
             MyBase.OnEnter(e)
             AddBlankRow()

@@ -141,6 +141,7 @@ Namespace sys_Utility
         Private view As DataView
         Private fields As String()
         Private picked As Boolean
+        Private caps, colWidths, formats As String()
 
         Public Sub New()
             Size = New Size(500, 350)
@@ -150,6 +151,7 @@ Namespace sys_Utility
             Controls.Add(txtFind)
             AddHandler txtFind.TextChanged, Sub(s, e) Narrow()
             AddHandler lst.DoubleClick, Sub(s, e) Pick()
+            AddHandler lst.DataBindingComplete, Sub(s, e) ApplyColumns()
         End Sub
 
         Public Sub A_LoadInfo(ByVal dt As DataTable, ByVal Headers As String, ByVal Widths As String, ByVal Title As String, ByVal Text As String, ByVal SearchFields As String, ByVal FormatDate As String, ByVal FormatNumber As String)
@@ -157,18 +159,28 @@ Namespace sys_Utility
             fields = SearchFields.Split("|"c)
             view = New DataView(dt)
             lst.DataSource = view
-            Dim caps As String() = Headers.Split("|"c), ws As String() = Widths.Split("|"c)
+            caps = Headers.Split("|"c)
+            colWidths = Widths.Split("|"c)
+            formats = {FormatDate, FormatNumber}
+            ApplyColumns()
+            txtFind.Text = Text
+            Narrow()
+        End Sub
+
+        ''' <summary>Captions, widths and formats of the listed columns; the others are hidden.</summary>
+        Private Sub ApplyColumns()
             For i As Integer = 0 To lst.Columns.Count - 1
                 Dim c As DataGridViewColumn = lst.Columns(i)
                 c.Visible = i < caps.Length
                 If Not c.Visible Then Continue For
                 c.HeaderText = caps(i)
-                If i < ws.Length AndAlso IsNumeric(ws(i)) Then c.Width = CInt(ws(i))
-                If c.ValueType Is GetType(Date) Then c.DefaultCellStyle.Format = FormatDate
-                If c.ValueType IsNot Nothing AndAlso c.ValueType IsNot GetType(String) AndAlso c.ValueType IsNot GetType(Date) Then c.DefaultCellStyle.Format = FormatNumber
+                If i < colWidths.Length AndAlso IsNumeric(colWidths(i)) Then c.Width = CInt(colWidths(i))
+                If c.ValueType Is GetType(Date) Then
+                    c.DefaultCellStyle.Format = formats(0)
+                ElseIf c.ValueType IsNot Nothing AndAlso c.ValueType IsNot GetType(String) Then
+                    c.DefaultCellStyle.Format = formats(1)
+                End If
             Next
-            txtFind.Text = Text
-            Narrow()
         End Sub
 
         Private Sub Narrow()
@@ -188,6 +200,11 @@ Namespace sys_Utility
         Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
             If keyData = Keys.Enter Then Pick() : Return True
             If keyData = Keys.Escape Then Close() : Return True
+            If (keyData = Keys.Down OrElse keyData = Keys.Up) AndAlso lst.CurrentRow IsNot Nothing Then
+                Dim r As Integer = lst.CurrentRow.Index + If(keyData = Keys.Down, 1, -1)
+                If r >= 0 AndAlso r < lst.Rows.Count Then lst.CurrentCell = lst.Rows(r).Cells(0)
+                Return True
+            End If
             Return MyBase.ProcessCmdKey(msg, keyData)
         End Function
 
