@@ -198,6 +198,7 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>Opens the editor on a cell; a hidden or fixed column gives the next visible one.</summary>
         Public Sub StartEditing(ByVal row As Integer, ByVal col As Integer, Optional ByVal ch As Char = ChrW(0))
             startedEditing = True
+            AddBlankRow()
             Dim c As Integer = Math.Max(col, Cols.Fixed) - Cols.Fixed
             Do While c < Columns.Count AndAlso Not Columns(c).Visible
                 c += 1

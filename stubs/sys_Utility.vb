@@ -157,11 +157,11 @@ Namespace sys_Utility
         Public Sub A_LoadInfo(ByVal dt As DataTable, ByVal Headers As String, ByVal Widths As String, ByVal Title As String, ByVal Text As String, ByVal SearchFields As String, ByVal FormatDate As String, ByVal FormatNumber As String)
             Me.Text = Title
             fields = SearchFields.Split("|"c)
-            view = New DataView(dt)
-            lst.DataSource = view
             caps = Headers.Split("|"c)
             colWidths = Widths.Split("|"c)
             formats = {FormatDate, FormatNumber}
+            view = New DataView(dt)
+            lst.DataSource = view
             ApplyColumns()
             txtFind.Text = Text
             Narrow()
