@@ -19,6 +19,14 @@ Namespace sys_InheritsForm
             Controls.Add(btnESC)
         End Sub
 
+        ''' <summary>A form may close itself while it loads: it then just does not show.</summary>
+        Protected Overrides Sub SetVisibleCore(ByVal value As Boolean)
+            Try
+                MyBase.SetVisibleCore(value)
+            Catch ex As ObjectDisposedException When IsDisposed
+            End Try
+        End Sub
+
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
             MyBase.OnKeyDown(e)
             If e.KeyCode = Keys.F11 Then RaiseEvent aaSaveFormatGrids(Me, EventArgs.Empty)

@@ -19,6 +19,12 @@ Public Module Harness
     Public ReadOnly Picks As New Queue(Of Integer)
     ''' <summary>The button a filter dialog (S01F_DKL_*) that opens is answered with.</summary>
     Public FilterButton As String = "btnNhan_Click"
+    ''' <summary>Sets the filter dialog's fields before it is answered.</summary>
+    Public FilterSetup As Action(Of Form)
+    ''' <summary>The filter dialog answered last.</summary>
+    Public LastFilter As Form
+    ''' <summary>The file a file dialog that opens is answered with; Nothing cancels it.</summary>
+    Public FileToOpen As String
     Private WithEvents Clock As Timer
 
     Public Sub Reset()
@@ -27,6 +33,8 @@ Public Module Harness
         Answers.Clear()
         Picks.Clear()
         FilterButton = "btnNhan_Click"
+        FilterSetup = Nothing
+        FileToOpen = Nothing
         If Clock Is Nothing Then Clock = New Timer With {.Interval = 50}
         Clock.Start()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
@@ -40,31 +48,52 @@ Public Module Harness
 
     Private Sub Clock_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Clock.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            If f.GetType.Name = "MessageBoxForm" AndAlso f.Visible Then
-                Dim text As String = CStr(f.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
-                Dim answer As String = If(Answers.Count > 0, Answers.Dequeue, "OK")
-                Messages.Add(text)
-                Dim b As Button = AllControls(f).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = answer)
-                If b Is Nothing Then b = AllControls(f).OfType(Of Button).First
-                b.PerformClick()
-            ElseIf f.Name.StartsWith("S01F_DKL_") AndAlso f.Visible AndAlso f.Modal Then
-                CallPrivate(f, FilterButton)
-            ElseIf TypeOf f Is sys_Utility.FormSearch AndAlso f.Visible Then
-                Dim pick As Integer = If(Picks.Count > 0, Picks.Dequeue, -1)
-                If pick < 0 Then
-                    f.Close()
+            Try
+                Answer(f)
+            Catch ex As Exception
+                Messages.Add("harness: " & ex.Message)
+                f.Close()
+            End Try
+        Next
+    End Sub
+
+    Private Sub Answer(ByVal f As Form)
+        If f.GetType.Name = "MessageBoxForm" AndAlso f.Visible Then
+            Dim text As String = CStr(f.GetType.GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
+            Dim answer As String = If(Answers.Count > 0, Answers.Dequeue, "OK")
+            Messages.Add(text)
+            Dim b As Button = AllControls(f).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = answer)
+            If b Is Nothing Then b = AllControls(f).OfType(Of Button).First
+            b.PerformClick()
+        ElseIf If(f.Name, "").StartsWith("S01F_DKL_") AndAlso f.Visible AndAlso f.Modal Then
+            LastFilter = f
+            If FilterSetup IsNot Nothing Then FilterSetup(f)
+            CallPrivate(f, FilterButton)
+        ElseIf f.GetType.FullName = "System.Windows.Forms.CommonDialog+DialogForm" AndAlso f.Visible Then
+            ' The file dialog: the file name is typed and Open pressed, or it is cancelled.
+            Dim name As Control = AllControls(f).FirstOrDefault(Function(c) TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)
+            If FileToOpen IsNot Nothing AndAlso name IsNot Nothing Then
+                name.Text = FileToOpen
+                AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
+            Else
+                AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Cancel").PerformClick()
+            End If
+            FileToOpen = Nothing
+        ElseIf TypeOf f Is sys_Utility.FormSearch AndAlso f.Visible Then
+            Dim pick As Integer = If(Picks.Count > 0, Picks.Dequeue, -1)
+            If pick < 0 Then
+                f.Close()
+            Else
+                Dim lst As DataGridView = AllControls(f).OfType(Of DataGridView).First
+                If pick < lst.Rows.Count Then
+                    lst.CurrentCell = lst.Rows(pick).Cells(0)
+                    CallPrivate(f, "Pick")
                 Else
-                    Dim lst As DataGridView = AllControls(f).OfType(Of DataGridView).First
-                    If pick < lst.Rows.Count Then
-                        lst.CurrentCell = lst.Rows(pick).Cells(0)
-                        CallPrivate(f, "Pick")
-                    Else
-                        Messages.Add("look-up has no row " & pick)
-                        f.Close()
-                    End If
+                    Messages.Add("look-up has no row " & pick)
+                    f.Close()
                 End If
             End If
-        Next
+        End If
     End Sub
 
     Public Iterator Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)

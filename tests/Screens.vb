@@ -102,6 +102,7 @@ Public Class Voucher
 
     ''' <summary>A new voucher with one line, saved with F4; returns its ID1.</summary>
     Public Shared Function CreateSaved(ByVal screen As Screen) As String
+        Messages.Clear()
         Dim v As New Voucher(screen, screen.NewForm())
         v.FillHeader()
         v.AddLine("HH001", 0, "5", "12000")
