@@ -160,7 +160,7 @@ Namespace sg_Controls
         Private Sub New(ByVal box As ComboBox)
             MyBase.New(box)
             cbo = box
-            AddHandler cbo.Format, Sub(s, e) e.Value = CType(e.ListItem, DataRowView)("Code").ToString & " - " & CType(e.ListItem, DataRowView)("Name").ToString
+            AddHandler cbo.Format, Sub(s, e) e.Value = (CType(e.ListItem, DataRowView)("Code").ToString & " - " & CType(e.ListItem, DataRowView)("Name").ToString).Trim(" "c, "-"c)
         End Sub
 
         ''' <summary>Binds the list; the chosen code stays chosen when the new list holds it.</summary>
