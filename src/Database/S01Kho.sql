@@ -45,62 +45,50 @@ CREATE PROCEDURE S01S_GetDataInfo_PhieuXuatKho(IN ID1 VARCHAR(30), IN lang VARCH
 CREATE PROCEDURE S01S_GetDataInfo_PhieuChuyenKho(IN ID1 VARCHAR(30), IN lang VARCHAR(5))
   SELECT i.* FROM S01T_PhieuNXCKho_INFO i WHERE i.ID1 = ID1 AND i.LoaiNX = 2 //
 
+-- Lines of a receipt (LoaiNX 0) or an issue (LoaiNX 1), with the item's name and unit and the
+-- warehouse's name.
+CREATE PROCEDURE S01S_GetDataItem_NX(IN LoaiNX INT, IN ID1 VARCHAR(30))
+  SELECT t.ID1, t.MaHang, h.Name AS TenHang, h.DVT, t.MaKho, k.Name AS TenKho, t.SoLuong, t.GiaVon,
+         t.ThanhTien, t.STTien, t.LoaiNX, t.Huy, t.GhiChu, t.ID
+  FROM S01T_PhieuNXCKho_ITEM t
+  LEFT JOIN S00T_HangHoa h ON h.Code = t.MaHang LEFT JOIN S00T_KhoHang k ON k.Code = t.MaKho
+  WHERE t.ID1 = ID1 AND t.LoaiNX = LoaiNX ORDER BY t.ID //
 CREATE PROCEDURE S01S_GetDataItem_PhieuNhapKho(IN ID1 VARCHAR(30), IN lang VARCHAR(5))
-  SELECT t.ID1, t.MaHang, h.Name AS TenHang, h.DVT, t.MaKho, k.Name AS TenKho, t.SoLuong, t.GiaVon,
-         t.ThanhTien, t.STTien, t.LoaiNX, t.Huy, t.GhiChu, t.ID
-  FROM S01T_PhieuNXCKho_ITEM t
-  LEFT JOIN S00T_HangHoa h ON h.Code = t.MaHang LEFT JOIN S00T_KhoHang k ON k.Code = t.MaKho
-  WHERE t.ID1 = ID1 AND t.LoaiNX = 0 ORDER BY t.ID //
+  CALL S01S_GetDataItem_NX(0, ID1) //
 CREATE PROCEDURE S01S_GetDataItem_PhieuXuatKho(IN ID1 VARCHAR(30), IN lang VARCHAR(5))
-  SELECT t.ID1, t.MaHang, h.Name AS TenHang, h.DVT, t.MaKho, k.Name AS TenKho, t.SoLuong, t.GiaVon,
-         t.ThanhTien, t.STTien, t.LoaiNX, t.Huy, t.GhiChu, t.ID
-  FROM S01T_PhieuNXCKho_ITEM t
-  LEFT JOIN S00T_HangHoa h ON h.Code = t.MaHang LEFT JOIN S00T_KhoHang k ON k.Code = t.MaKho
-  WHERE t.ID1 = ID1 AND t.LoaiNX = 1 ORDER BY t.ID //
+  CALL S01S_GetDataItem_NX(1, ID1) //
 CREATE PROCEDURE S01S_GetDataItem_PhieuChuyenKho(IN ID1 VARCHAR(30), IN lang VARCHAR(5))
   SELECT t.ID1, t.MaHang, h.Name AS TenHang, h.DVT, t.SoLuong, t.GiaVon, t.ThanhTien, t.STTien,
          t.LoaiNX, t.Huy, t.GhiChu, t.ID
   FROM S01T_PhieuNXCKho_ITEM t LEFT JOIN S00T_HangHoa h ON h.Code = t.MaHang
   WHERE t.ID1 = ID1 AND t.LoaiNX = 2 ORDER BY t.ID //
 
--- The lists: vouchers not cancelled, dated (NgayHT) in the range, narrowed by the filters that
+-- The lists: vouchers of a kind (LoaiNX) not cancelled, dated (NgayHT) in the range, narrowed by the filters that
 -- are not empty. Type 0 is the list on screen, Type 1 the rows exported to Excel.
+CREATE PROCEDURE S01S_GetList_NX(IN LoaiNX INT, IN TuNgay VARCHAR(30), IN DenNgay VARCHAR(30), IN MaNV VARCHAR(30),
+  IN MaPhieu VARCHAR(30), IN MaKho VARCHAR(30), IN NhomHang VARCHAR(30), IN MaHang VARCHAR(30), IN lang VARCHAR(5), IN Type INT)
+BEGIN
+  CREATE OR REPLACE TEMPORARY TABLE tmpList AS
+  SELECT i.ID1, i.ID2, i.NgayHT, i.NgayLap, i.LoaiCT, i.MaKH, kh.Name AS TenKH, i.MaNV, nv.Name AS TenNV,
+           i.TongSL, i.TongTien, i.GhiChu
+    FROM S01T_PhieuNXCKho_INFO i
+    LEFT JOIN S00T_DoiTuong kh ON kh.Code = i.MaKH LEFT JOIN S00T_NhanVien nv ON nv.Code = i.MaNV
+    WHERE i.LoaiNX = LoaiNX AND i.Huy = 0 AND i.NgayHT BETWEEN CAST(TuNgay AS DATETIME) AND CAST(DenNgay AS DATETIME)
+      AND (IFNULL(MaNV, '') = '' OR i.MaNV = MaNV) AND (IFNULL(MaPhieu, '') = '' OR i.ID2 LIKE CONCAT('%', MaPhieu, '%'))
+      AND (IFNULL(MaKho, '') = '' OR EXISTS (SELECT 1 FROM S01T_PhieuNXCKho_ITEM t WHERE t.ID1 = i.ID1 AND t.MaKho = MaKho))
+      AND (IFNULL(NhomHang, '') = '' OR EXISTS (SELECT 1 FROM S01T_PhieuNXCKho_ITEM t JOIN S00T_HangHoa h ON h.Code = t.MaHang WHERE t.ID1 = i.ID1 AND h.NhomHang = NhomHang))
+      AND (IFNULL(MaHang, '') = '' OR EXISTS (SELECT 1 FROM S01T_PhieuNXCKho_ITEM t WHERE t.ID1 = i.ID1 AND t.MaHang = MaHang))
+    ORDER BY i.NgayHT, i.ID2;
+  IF Type = 1 THEN SELECT ID2, NgayHT, TenKH, TenNV, TongSL, TongTien, GhiChu FROM tmpList ORDER BY NgayHT, ID2;
+  ELSE SELECT * FROM tmpList ORDER BY NgayHT, ID2;
+  END IF;
+END //
 CREATE PROCEDURE S01S_GetList_PhieuNhapKho(IN TuNgay VARCHAR(30), IN DenNgay VARCHAR(30), IN MaNV VARCHAR(30),
   IN MaPhieu VARCHAR(30), IN MaKho VARCHAR(30), IN NhomHang VARCHAR(30), IN MaHang VARCHAR(30), IN lang VARCHAR(5), IN Type INT)
-BEGIN
-  CREATE OR REPLACE TEMPORARY TABLE tmpList AS
-  SELECT i.ID1, i.ID2, i.NgayHT, i.NgayLap, i.LoaiCT, i.MaKH, kh.Name AS TenKH, i.MaNV, nv.Name AS TenNV,
-           i.TongSL, i.TongTien, i.GhiChu
-    FROM S01T_PhieuNXCKho_INFO i
-    LEFT JOIN S00T_DoiTuong kh ON kh.Code = i.MaKH LEFT JOIN S00T_NhanVien nv ON nv.Code = i.MaNV
-    WHERE i.LoaiNX = 0 AND i.Huy = 0 AND i.NgayHT BETWEEN CAST(TuNgay AS DATETIME) AND CAST(DenNgay AS DATETIME)
-      AND (IFNULL(MaNV, '') = '' OR i.MaNV = MaNV) AND (IFNULL(MaPhieu, '') = '' OR i.ID2 LIKE CONCAT('%', MaPhieu, '%'))
-      AND (IFNULL(MaKho, '') = '' OR EXISTS (SELECT 1 FROM S01T_PhieuNXCKho_ITEM t WHERE t.ID1 = i.ID1 AND t.MaKho = MaKho))
-      AND (IFNULL(NhomHang, '') = '' OR EXISTS (SELECT 1 FROM S01T_PhieuNXCKho_ITEM t JOIN S00T_HangHoa h ON h.Code = t.MaHang WHERE t.ID1 = i.ID1 AND h.NhomHang = NhomHang))
-      AND (IFNULL(MaHang, '') = '' OR EXISTS (SELECT 1 FROM S01T_PhieuNXCKho_ITEM t WHERE t.ID1 = i.ID1 AND t.MaHang = MaHang))
-    ORDER BY i.NgayHT, i.ID2;
-  IF Type = 1 THEN SELECT ID2, NgayHT, TenKH, TenNV, TongSL, TongTien, GhiChu FROM tmpList ORDER BY NgayHT, ID2;
-  ELSE SELECT * FROM tmpList ORDER BY NgayHT, ID2;
-  END IF;
-END //
+  CALL S01S_GetList_NX(0, TuNgay, DenNgay, MaNV, MaPhieu, MaKho, NhomHang, MaHang, lang, Type) //
 CREATE PROCEDURE S01S_GetList_PhieuXuatKho(IN TuNgay VARCHAR(30), IN DenNgay VARCHAR(30), IN MaNV VARCHAR(30),
   IN MaPhieu VARCHAR(30), IN MaKho VARCHAR(30), IN NhomHang VARCHAR(30), IN MaHang VARCHAR(30), IN lang VARCHAR(5), IN Type INT)
-BEGIN
-  CREATE OR REPLACE TEMPORARY TABLE tmpList AS
-  SELECT i.ID1, i.ID2, i.NgayHT, i.NgayLap, i.LoaiCT, i.MaKH, kh.Name AS TenKH, i.MaNV, nv.Name AS TenNV,
-           i.TongSL, i.TongTien, i.GhiChu
-    FROM S01T_PhieuNXCKho_INFO i
-    LEFT JOIN S00T_DoiTuong kh ON kh.Code = i.MaKH LEFT JOIN S00T_NhanVien nv ON nv.Code = i.MaNV
-    WHERE i.LoaiNX = 1 AND i.Huy = 0 AND i.NgayHT BETWEEN CAST(TuNgay AS DATETIME) AND CAST(DenNgay AS DATETIME)
-      AND (IFNULL(MaNV, '') = '' OR i.MaNV = MaNV) AND (IFNULL(MaPhieu, '') = '' OR i.ID2 LIKE CONCAT('%', MaPhieu, '%'))
-      AND (IFNULL(MaKho, '') = '' OR EXISTS (SELECT 1 FROM S01T_PhieuNXCKho_ITEM t WHERE t.ID1 = i.ID1 AND t.MaKho = MaKho))
-      AND (IFNULL(NhomHang, '') = '' OR EXISTS (SELECT 1 FROM S01T_PhieuNXCKho_ITEM t JOIN S00T_HangHoa h ON h.Code = t.MaHang WHERE t.ID1 = i.ID1 AND h.NhomHang = NhomHang))
-      AND (IFNULL(MaHang, '') = '' OR EXISTS (SELECT 1 FROM S01T_PhieuNXCKho_ITEM t WHERE t.ID1 = i.ID1 AND t.MaHang = MaHang))
-    ORDER BY i.NgayHT, i.ID2;
-  IF Type = 1 THEN SELECT ID2, NgayHT, TenKH, TenNV, TongSL, TongTien, GhiChu FROM tmpList ORDER BY NgayHT, ID2;
-  ELSE SELECT * FROM tmpList ORDER BY NgayHT, ID2;
-  END IF;
-END //
+  CALL S01S_GetList_NX(1, TuNgay, DenNgay, MaNV, MaPhieu, MaKho, NhomHang, MaHang, lang, Type) //
 CREATE PROCEDURE S01S_GetList_PhieuChuyenKho(IN TuNgay VARCHAR(30), IN DenNgay VARCHAR(30), IN MaNV VARCHAR(30),
   IN MaPhieu VARCHAR(30), IN KhoNhap VARCHAR(30), IN KhoXuat VARCHAR(30), IN NhomHang VARCHAR(30), IN MaHang VARCHAR(30),
   IN lang VARCHAR(5), IN Type INT)
