@@ -26,6 +26,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         ''' <summary>Closes the window showing a file, so that it can be written again.</summary>
         Friend Shared Sub Release(ByVal path As String)
+            path = System.IO.Path.GetFullPath(path)
             If shown.ContainsKey(path) Then
                 shown(path).Dispose()
                 shown.Remove(path)

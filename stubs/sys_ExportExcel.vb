@@ -46,7 +46,7 @@ Namespace sys_ExportExcel
         ''' <summary>Copies the template to strFile and opens the copy.</summary>
         Public Sub CreateTemplate(ByVal strFile As String, ByVal strTemplate As String, ByRef oExcel As Excel.Application, ByRef wBook As Excel.Workbook, ByRef wSheets As Excel.Sheets, Optional ByVal Sheet As Integer = 1)
             strFile = Norm(strFile)
-            Excel.Application.Release(Path.GetFullPath(strFile))
+            Excel.Application.Release(strFile)
             File.Copy(Norm(strTemplate), strFile, True)
             If oExcel Is Nothing Then oExcel = New Excel.ApplicationClass
             wBook = New Excel.Workbook(strFile, Open(strFile))
