@@ -350,8 +350,8 @@ Public Class S01F_PhieuChuyenKho
             MsgError &= "Ngày HT không được để trống." & vbCrLf
             If iFocus = 0 Then iFocus = 4
         End If
-        ' The empty-grid check sets no focus target.
-        If dtItem.Rows.Count = 0 Then
+        ' The empty-grid check sets no focus target. Deleted rows do not count.
+        If dtItem.Select().Length = 0 Then
             MsgError &= "Chưa nhập hàng hoá." & vbCrLf
         End If
 
@@ -420,11 +420,13 @@ Public Class S01F_PhieuChuyenKho
                     ' every item row.
                     GetDataForSave()
 
+                    ' Copies are written, so the form's rows keep their changes until the commit
+                    ' and a rolled-back attempt can be written again.
                     S01M_Kho.o.Add_NewCommand("select * from S01T_PhieuNXCKho_INFO", CType(sys_ConData.sys_ConData.cmdType.Text, sys_ConData.sys_ConData.cmdType))
-                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtInfo)
+                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtInfo.Copy)
 
                     S01M_Kho.o.Add_NewCommand("select * from S01T_PhieuNXCKho_ITEM", CType(sys_ConData.sys_ConData.cmdType.Text, sys_ConData.sys_ConData.cmdType))
-                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtItem)
+                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtItem.Copy)
 
 
                     ' Counters are advanced only after both tables were written and before the
@@ -440,13 +442,15 @@ Public Class S01F_PhieuChuyenKho
 
                     'commit data in the tables
                     S01M_Kho.o.CommitTransaction()
+                    dtInfo.AcceptChanges()
+                    dtItem.AcceptChanges()
 
                     Exit Sub
                 Catch ex As Exception
                     S01M_Kho.o.RollBackTransaction()
                     If Mode = CStatus_Form.Status_Form.AddNew Then
-                        ' The update may have changed row states before failing. Accepting and
-                        ' then marking the rows Added makes the next attempt insert them again.
+                        ' Accepting and then marking the rows Added makes the next attempt insert
+                        ' them again.
                         dtInfo.AcceptChanges()
                         dtInfo.Rows(0).SetAdded()
                         dtItem.AcceptChanges()
@@ -688,11 +692,11 @@ Public Class S01F_PhieuChuyenKho
             ElseIf g.Cols(e.Col).Name.ToLower = "ThanhTien".ToLower Then
 
                 ' A typed amount that differs from quantity × cost back-computes the cost. For
-                ' example, 50,000 over 4 gives GiaVon 12,500. STTien is then set to True, so later
-                ' quantity or cost edits stop overwriting the amount.
+                ' example, 50,000 over 4 gives GiaVon 12,500; with quantity 0 GiaVon stays. STTien
+                ' is then set to True, so later quantity or cost edits stop overwriting the amount.
                 If g(g.Row, "ThanhTien") <> (g(g.Row, "SoLuong") * g(g.Row, "GiaVon")) Then
 
-                    g(g.Row, "GiaVon") = g(g.Row, "ThanhTien") / g(g.Row, "SoLuong")
+                    If g(g.Row, "SoLuong") <> 0 Then g(g.Row, "GiaVon") = g(g.Row, "ThanhTien") / g(g.Row, "SoLuong")
                     g(g.Row, "STTien") = True 'Neu truong STTien = 1 : so khong tu dong
                     TinhTongTien()
 
@@ -748,7 +752,7 @@ Public Class S01F_PhieuChuyenKho
         Try
             ' On close, an editor value that is not a known Code clears the name and unit, then
             ' reopens editing.
-            If dtHangHoa.Select("Code='" & g.Editor.Text & "'").Length = 0 Then
+            If dtHangHoa.Select("Code='" & g.Editor.Text.Replace("'", "''") & "'").Length = 0 Then
                 g.Editor.Text = ""
                 g(g.Row, "TenHang") = ""
                 g(g.Row, "DVT") = ""

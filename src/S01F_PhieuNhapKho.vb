@@ -326,15 +326,17 @@ Public Class S01F_PhieuNhapKho
             S01M_Kho.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, strMaPhieu)
             S01M_Kho.o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, lg)
             dtItem = S01M_Kho.o.ExecCommand_ReturnTable(S01M_Kho.o.Get_NewCommand)
-            ' When the form is built with a DataTable ("NHH"), the item lines from the database
-            ' are replaced by the passed rows. SetAdded works only on unchanged rows, so
-            ' AcceptChanges comes first. Every row is then inserted as new on save.
+            ' When the form is built with a DataTable ("NHH"), the item lines of the first new
+            ' voucher are the passed rows. SetAdded works only on unchanged rows, so
+            ' AcceptChanges comes first. Every row is then inserted as new on save. The rows are
+            ' used once, so a later reload shows the saved lines.
             If dtData.Rows.Count > 0 Then
                 dtItem = dtData.Copy
                 dtItem.AcceptChanges()
                 For Each drIt As DataRow In dtItem.Rows
                     drIt.SetAdded()
                 Next
+                dtData.Clear()
             End If
         Catch ex As Exception
             Throw ex
@@ -403,11 +405,11 @@ Public Class S01F_PhieuNhapKho
             s = s & "Chưa nhập đối tác." & vbNewLine
             If Err = 0 Then Err = 2
         End If
-        ' A missing warehouse is reported but moves no focus.
-        If dtItem.Select("MaKho='' and MaHang<>''").Length > 0 Then
+        ' A missing warehouse, empty or never set, is reported but moves no focus.
+        If dtItem.Select("IsNull(MaKho,'')='' and MaHang<>''").Length > 0 Then
             s = s & "Chưa nhập mã kho." & vbNewLine
         End If
-        If dtItem.Rows.Count = 0 Then
+        If dtItem.Select().Length = 0 Then
             s = s & "Chưa nhập hàng hoá và giá." & vbNewLine
         End If
 
@@ -472,11 +474,13 @@ Public Class S01F_PhieuNhapKho
 
                     GetDataForSave()
 
+                    ' Copies are written, so the form's rows keep their changes until the commit
+                    ' and a rolled-back attempt can be written again.
                     S01M_Kho.o.Add_NewCommand("select * from S01T_PhieuNXCKho_INFO", sys_ConData.sys_ConData.cmdType.Text)
-                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtInfo)
+                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtInfo.Copy)
 
                     S01M_Kho.o.Add_NewCommand("select * from S01T_PhieuNXCKho_ITEM", sys_ConData.sys_ConData.cmdType.Text)
-                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtItem)
+                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtItem.Copy)
 
                     ' The counters are advanced only after both tables are written, and inside the
                     ' same transaction. A rollback therefore also undoes the increment, so no
@@ -489,11 +493,12 @@ Public Class S01F_PhieuNhapKho
                     End If
 
                     S01M_Kho.o.CommitTransaction()
+                    dtInfo.AcceptChanges()
+                    dtItem.AcceptChanges()
                     Exit For
                 Catch ex As Exception
                     S01M_Kho.o.RollBackTransaction()
                     If Mode = CStatus_Form.Status_Form.New_Form Then
-                        ' A failed UpdateTable may have left some rows marked as saved.
                         ' AcceptChanges followed by SetAdded puts every row back to Added, so the
                         ' next attempt inserts the whole voucher again.
                         dtInfo.AcceptChanges()
@@ -504,8 +509,7 @@ Public Class S01F_PhieuNhapKho
                                 dr.SetAdded()
                             End If
                         Next
-                        ' This waits 1.5 s before the next attempt, and only for a new voucher. In
-                        ' edit mode the row states are left as they are.
+                        ' This waits 1.5 s before the next attempt, and only for a new voucher.
                         Threading.Thread.Sleep(1500)
                     End If
                     ' After the last attempt the error is passed on, and btnF4_Click shows it as a
@@ -748,11 +752,12 @@ Public Class S01F_PhieuNhapKho
 
             ElseIf g.Cols(e.Col).Name.ToLower = "ThanhTien".ToLower Then
                 ' If a typed amount differs from quantity × cost, the cost is derived from it
-                ' instead, e.g. 60000 / 4 = 15000, and the row is marked so its amount is kept. If
-                ' the amount matches, the row goes back to derived mode.
+                ' instead, e.g. 60000 / 4 = 15000, and the row is marked so its amount is kept. With
+                ' no quantity yet the cost stays as it is. If the amount matches, the row goes back
+                ' to derived mode.
                 If g.Item(g.Row, "ThanhTien") <> g.Item(g.Row, "SoLuong") * g.Item(g.Row, "GiaVon") Then
                     'tính giá vốn
-                    g.Item(g.Row, "GiaVon") = g.Item(g.Row, "ThanhTien") / g.Item(g.Row, "SoLuong")
+                    If g.Item(g.Row, "SoLuong") <> 0 Then g.Item(g.Row, "GiaVon") = g.Item(g.Row, "ThanhTien") / g.Item(g.Row, "SoLuong")
                     g.Item(g.Row, "STTien") = True
                     TinhTongTien()
                 Else
@@ -805,7 +810,7 @@ Public Class S01F_PhieuNhapKho
         Try
             ' If the code left in the editor is not a known item, its name and unit are cleared
             ' and editing restarts one column left of MaHang.
-            If dtHangHoa.Select("Code='" & g.Editor.Text & "'").Length = 0 Then
+            If dtHangHoa.Select("Code='" & g.Editor.Text.Replace("'", "''") & "'").Length = 0 Then
                 g.Editor.Text = ""
                 g.Item(g.Row, "TenHang") = ""
                 g.Item(g.Row, "DVT") = ""
@@ -830,7 +835,7 @@ Public Class S01F_PhieuNhapKho
     Private Sub sfKho_aaFormClose() Handles sfKho.aaFormClose
         Try
             ' An unknown warehouse code is cleared, like the item lookup above.
-            If dtKhoHang.Select("Code='" & g.Editor.Text & "'").Length = 0 Then
+            If dtKhoHang.Select("Code='" & g.Editor.Text.Replace("'", "''") & "'").Length = 0 Then
                 g.Editor.Text = ""
                 g.Item(g.Row, "TenKho") = ""
                 g.StartEditing(g.Row, g.Cols("MaKho").Index - 1)
@@ -929,14 +934,16 @@ Public Class S01F_PhieuNhapKho
             DtKho = New DataTable
             DtKho = exExcel.GetSheetData(txtDuongDan.aaText, cboSheet.aaValueCode, ExRangeEx).Tables(0)
             ' The sheet must have columns named MaHang, TenHang, SoLuong, GiaVon, ThanhTien and
-            ' GhiChu. Every imported line goes to the first default warehouse.
+            ' GhiChu. Every imported line goes to the first default warehouse, if there is one.
             For Each drKho In DtKho.Rows
                 dr = dtItem.NewRow
                 dr("ID1") = txtID1.aaText
                 dr("MaHang") = drKho("MaHang")
                 dr("TenHang") = drKho("TenHang")
-                dr("MaKho") = dtKhoMacDinh.Rows(0)("Code")
-                dr("TenKho") = dtKhoMacDinh.Rows(0)("Name")
+                If dtKhoMacDinh.Rows.Count > 0 Then
+                    dr("MaKho") = dtKhoMacDinh.Rows(0)("Code")
+                    dr("TenKho") = dtKhoMacDinh.Rows(0)("Name")
+                End If
                 dr("SoLuong") = drKho("SoLuong")
                 dr("GiaVon") = drKho("GiaVon")
                 dr("ThanhTien") = drKho("ThanhTien")

@@ -272,15 +272,16 @@ Public Class S01F_PhieuXuatKho
             S01M_Kho.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, strMaPhieu)
             S01M_Kho.o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, lg)
             dtItem = S01M_Kho.o.ExecCommand_ReturnTable(S01M_Kho.o.Get_NewCommand)
-            ' A table passed to the constructor replaces the items just loaded. AcceptChanges and
-            ' then SetAdded make every copied row an insert on save, whatever its state in the
-            ' caller's table.
+            ' A table passed to the constructor replaces the items of the first new slip.
+            ' AcceptChanges and then SetAdded make every copied row an insert on save, whatever its
+            ' state in the caller's table. It is used once, so a later reload shows the saved items.
             If dtData.Rows.Count > 0 Then
                 dtItem = dtData.Copy
                 dtItem.AcceptChanges()
                 For Each dr As DataRow In dtItem.Rows
                     dr.SetAdded()
                 Next
+                dtData.Clear()
             End If
 
         Catch ex As Exception
@@ -337,11 +338,11 @@ Public Class S01F_PhieuXuatKho
             strMsg &= "Chưa nhập đối tác." & vbCrLf
             If intPos = 0 Then intPos = 2
         End If
-        If dtItem.Select("MaKho='' and MaHang<>''").Length > 0 Then
+        If dtItem.Select("IsNull(MaKho,'')='' and MaHang<>''").Length > 0 Then
             strMsg &= "Chưa nhập mã kho." & vbCrLf
         End If
-        ' Deleted rows still count here.
-        If dtItem.Rows.Count = 0 Then
+        ' Deleted rows do not count here.
+        If dtItem.Select().Length = 0 Then
             strMsg &= "Chưa nhập hàng hoá và giá." & vbCrLf
         End If
         ' 1900-01-01 is the picker's design-time value and is treated as empty.
@@ -403,13 +404,15 @@ Public Class S01F_PhieuXuatKho
                     ' ID1 actually being saved.
                     GetDataForSave()
 
+                    ' Copies are written, so the form's rows keep their changes until the commit
+                    ' and a rolled-back attempt can be written again.
                     '1. Luu Info
                     S01M_Kho.o.Add_NewCommand("select * from S01T_PhieuNXCKho_INFO", sys_ConData.sys_ConData.cmdType.Text)
-                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtInfo)
+                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtInfo.Copy)
 
                     '2. Luu Item
                     S01M_Kho.o.Add_NewCommand("select * from S01T_PhieuNXCKho_ITEM", sys_ConData.sys_ConData.cmdType.Text)
-                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtItem)
+                    S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtItem.Copy)
 
                     ' Counters are advanced only after both tables have been written, and inside
                     ' the same transaction as the writes.
@@ -420,14 +423,14 @@ Public Class S01F_PhieuXuatKho
                         TangMaDVCS()
                     End If
                     S01M_Kho.o.CommitTransaction()
+                    dtInfo.AcceptChanges() : dtItem.AcceptChanges()
                     Exit For
                 Catch ex As Exception
                     S01M_Kho.o.RollBackTransaction()
                     If Mode = CStatus_Form.Status_Form.Normal_Mode Then
-                        ' A failed insert leaves the rows in a mixed state. AcceptChanges followed
-                        ' by SetAdded turns every row back into a pending insert for the next
-                        ' attempt. SetAdded only works on Unchanged rows, which is why
-                        ' AcceptChanges comes first.
+                        ' AcceptChanges followed by SetAdded turns every row back into a pending
+                        ' insert for the next attempt. SetAdded only works on Unchanged rows, which
+                        ' is why AcceptChanges comes first.
                         dtInfo.AcceptChanges()
                         dtInfo.Rows(0).SetAdded()
                         dtItem.AcceptChanges()
@@ -623,10 +626,10 @@ Public Class S01F_PhieuXuatKho
                 End If
             ElseIf g.Cols(e.Col).Name.ToLower = "ThanhTien".ToLower Then
                 ' A typed amount that differs from quantity × cost sets the cost from it and sets
-                ' STTien. For example, amount 100 with quantity 4 gives cost 25. From then on,
-                ' later quantity or cost edits leave the amount alone.
+                ' STTien. For example, amount 100 with quantity 4 gives cost 25; with quantity 0 the
+                ' cost stays. From then on, later quantity or cost edits leave the amount alone.
                 If g(g.Row, "ThanhTien") <> g(g.Row, "SoLuong") * g(g.Row, "GiaVon") Then
-                    g(g.Row, "GiaVon") = g(g.Row, "ThanhTien") / g(g.Row, "SoLuong")
+                    If g(g.Row, "SoLuong") <> 0 Then g(g.Row, "GiaVon") = g(g.Row, "ThanhTien") / g(g.Row, "SoLuong")
                     g(g.Row, "STTien") = True
                     TinhTongTien()
                 Else

@@ -34,6 +34,11 @@ Public Class OutputTests
             Dim id As String = v.Text("txtID1").aaText
             Assert.Equal(2L, CLng(Scalar("select count(*) from S01T_PhieuNXCKho_ITEM where ID1=@p0 and LoaiNX=@p1", id, i)))
             Assert.Equal(11000D, CDec(Scalar("select TongTien from S01T_PhieuNXCKho_INFO where ID1=@p0", id)))
+            ' Edited and saved again, it keeps the same lines.
+            Press(v.Form, Keys.F2)
+            Press(v.Form, Keys.F4)
+            Assert.Equal({"Lưu thành công!", "Lưu thành công!"}, Messages.ToArray)
+            Assert.Equal(2L, CLng(Scalar("select count(*) from S01T_PhieuNXCKho_ITEM where ID1=@p0", id)))
         Next
         Reset()
     End Sub

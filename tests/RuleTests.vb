@@ -46,6 +46,18 @@ Public Class RuleTests
             Press(v.Form, Keys.F4)
             Assert.Contains("Chưa nhập mã kho.", Messages.Single)
             Assert.True(v.Button("btnF4").Enabled)
+            ' Where no warehouse is the default, a new line has none at all.
+            Scalar("update S00T_KhoHang set MacDinh=0")
+            Try
+                Messages.Clear()
+                v = New Voucher(s, s.NewForm())
+                v.FillHeader()
+                v.AddLine("HH001", 0, "1", "100")
+                Press(v.Form, Keys.F4)
+                Assert.Contains("Chưa nhập mã kho.", Messages.Single)
+            Finally
+                Scalar("update S00T_KhoHang set MacDinh=1 where Code='KHO01'")
+            End Try
         Next
         Reset()
     End Sub

@@ -80,6 +80,11 @@ Public Class VoucherTests
                 Assert.Equal("KHO02", g(r2, "MaKho"))
                 Assert.Equal("Kho chi nhánh", g(r2, "TenKho"))
             End If
+            ' An amount typed before any quantity is kept, and the cost stays.
+            Dim r4 As Integer = v.AddLine("HH004", 0)
+            TypeCell(g, r4, "ThanhTien", "5000")
+            Assert.Equal(0D, CDec(g(r4, "GiaVon")))
+            Assert.True(CBool(g(r4, "STTien")))
             Assert.Empty(Messages)
         Next
         Reset()
@@ -153,6 +158,20 @@ Public Class VoucherTests
             Assert.Equal("sửa", Scalar("select GhiChu from S01T_PhieuNXCKho_INFO where ID1=@p0", id))
             Assert.Equal(1L, CLng(Scalar("select count(*) from S01T_PhieuNXCKho_ITEM where ID1=@p0", id)))
             Assert.Equal(7D, CDec(Scalar("select SoLuong from S01T_PhieuNXCKho_ITEM where ID1=@p0", id)))
+            ' A save the database refuses, then done again, writes the header and every line.
+            Messages.Clear()
+            Press(v.Form, Keys.F2)
+            v.Text("txtGhiChu").aaText = "lần 2"
+            v.AddLine("HH003", 0, "1", "10")
+            Dim r As Integer = v.AddLine("HH004", 0, "1", "10")
+            v.Grid(r, "GhiChu") = New String("x"c, 600)
+            Press(v.Form, Keys.F4)
+            Assert.StartsWith("Lưu thất bại!", Messages.Single)
+            v.Grid(r, "GhiChu") = "ok"
+            Press(v.Form, Keys.F4)
+            Assert.Equal("Lưu thành công!", Messages.Last)
+            Assert.Equal("lần 2", Scalar("select GhiChu from S01T_PhieuNXCKho_INFO where ID1=@p0", id))
+            Assert.Equal(3L, CLng(Scalar("select count(*) from S01T_PhieuNXCKho_ITEM where ID1=@p0", id)))
         Next
         Reset()
     End Sub
