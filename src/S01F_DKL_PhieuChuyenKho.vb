@@ -31,7 +31,8 @@ Public Class S01F_DKL_PhieuChuyenKho
         ' This call is required by the designer.
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
-        find = 0
+        ' Any close but Nhận reports 1, as Bỏ qua does.
+        find = 1
         sec = New sg_Sercurity.sg_Sercurity
         lg = "v"
         o = New sys_ConData.sys_ConData
@@ -42,7 +43,8 @@ Public Class S01F_DKL_PhieuChuyenKho
         ' This call is required by the designer.
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
-        find = 0
+        ' Any close but Nhận reports 1, as Bỏ qua does.
+        find = 1
         sec = objSec
         lg = strLang
         o = objData

@@ -31,7 +31,8 @@ Public Class S01F_DKL_PhieuNhapKho
 
     Public Sub New()
         InitializeComponent()
-        find = 0
+        ' Any close but Nhận reports 1, as Bỏ qua does.
+        find = 1
         sec = New sg_Sercurity.sg_Sercurity
         lg = "v"
         ' S01M_Kho.o is shared, so each constructor replaces the connection object for all code
@@ -40,7 +41,8 @@ Public Class S01F_DKL_PhieuNhapKho
     End Sub
     Public Sub New(ByVal objData As sys_ConData.sys_ConData, ByVal objSec As sg_Sercurity.sg_Sercurity, ByVal strLang As String)
         InitializeComponent()
-        find = 0
+        ' Any close but Nhận reports 1, as Bỏ qua does.
+        find = 1
         sec = objSec
         lg = strLang
         S01M_Kho.o = objData

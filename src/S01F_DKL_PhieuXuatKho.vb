@@ -37,7 +37,8 @@ Public Class S01F_DKL_PhieuXuatKho
 
     Public Sub New()
         InitializeComponent()
-        find = 0
+        ' Any close but Nhận reports 1, as Bỏ qua does.
+        find = 1
         sec = New sg_Sercurity.sg_Sercurity
         lg = "v"
         ' Each constructor replaces S01M_Kho.o, which LoadData reads to fill the combo lists.
@@ -45,7 +46,8 @@ Public Class S01F_DKL_PhieuXuatKho
     End Sub
     Public Sub New(ByVal objData As sys_ConData.sys_ConData, ByVal objSec As sg_Sercurity.sg_Sercurity, ByVal strLang As String)
         InitializeComponent()
-        find = 0
+        ' Any close but Nhận reports 1, as Bỏ qua does.
+        find = 1
         sec = objSec
         lg = strLang
         S01M_Kho.o = objData

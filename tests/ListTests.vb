@@ -49,6 +49,18 @@ Public Class ListTests
             FilterButton = "btnBoQua_Click"
             list = OpenList(i)
             Assert.False(list.Visible)
+            ' So does closing the dialog otherwise, or its failing to load.
+            FilterButton = "Close"
+            list = OpenList(i)
+            Assert.False(list.Visible)
+            FilterButton = "btnNhan_Click"
+            Scalar("rename table S00T_NhomHang to S00T_NhomHang_off")
+            Try
+                list = OpenList(i)
+                Assert.False(list.Visible)
+            Finally
+                Scalar("rename table S00T_NhomHang_off to S00T_NhomHang")
+            End Try
             Assert.Empty(Messages)
         Next
         Reset()
