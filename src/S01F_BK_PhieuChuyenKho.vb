@@ -281,6 +281,7 @@ Public Class S01F_BK_PhieuChuyenKho
             FormatGrid()
             g.Redraw = True
         Catch ex As Exception
+            g.Redraw = True
 
         End Try
     End Sub

@@ -326,6 +326,7 @@ Public Class S01F_BK_PhieuNhapKho
             FormatGrid()
             g.Redraw = True
         Catch ex As Exception
+            g.Redraw = True
         End Try
     End Sub
 End Class

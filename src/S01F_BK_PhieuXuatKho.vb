@@ -298,6 +298,7 @@ Public Class S01F_BK_PhieuXuatKho
             FormatGrid()
             g.Redraw = True
         Catch ex As Exception
+            g.Redraw = True
         End Try
     End Sub
 End Class
