@@ -449,18 +449,7 @@ Public Class S01F_PhieuChuyenKho
                 Catch ex As Exception
                     S01M_Kho.o.RollBackTransaction()
                     If Mode = CStatus_Form.Status_Form.AddNew Then
-                        ' Accepting and then marking the rows Added makes the next attempt insert
-                        ' them again.
-                        dtInfo.AcceptChanges()
-                        dtInfo.Rows(0).SetAdded()
-                        dtItem.AcceptChanges()
-                        Dim dr As DataRow
-                        For Each dr In dtItem.Rows
-                            ' Deleted rows cannot be marked Added, so they are skipped.
-                            If (Not dr.RowState = DataRowState.Deleted) And (Not dr.RowState = DataRowState.Detached) Then
-                                dr.SetAdded()
-                            End If
-                        Next
+                        ' The rows are still Added, so the next attempt inserts them again.
                         Threading.Thread.Sleep(1500)
                     End If
                     ' Only the last attempt's error is rethrown; earlier errors are dropped.

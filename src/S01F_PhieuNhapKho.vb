@@ -499,17 +499,8 @@ Public Class S01F_PhieuNhapKho
                 Catch ex As Exception
                     S01M_Kho.o.RollBackTransaction()
                     If Mode = CStatus_Form.Status_Form.New_Form Then
-                        ' AcceptChanges followed by SetAdded puts every row back to Added, so the
-                        ' next attempt inserts the whole voucher again.
-                        dtInfo.AcceptChanges()
-                        dtInfo.Rows(0).SetAdded()
-                        dtItem.AcceptChanges()
-                        For Each dr As DataRow In dtItem.Rows
-                            If Not (dr.RowState = DataRowState.Deleted) And Not (dr.RowState = DataRowState.Detached) Then
-                                dr.SetAdded()
-                            End If
-                        Next
-                        ' This waits 1.5 s before the next attempt, and only for a new voucher.
+                        ' The rows are still Added, so the next attempt inserts the whole voucher
+                        ' again. This waits 1.5 s before it, and only for a new voucher.
                         Threading.Thread.Sleep(1500)
                     End If
                     ' After the last attempt the error is passed on, and btnF4_Click shows it as a

@@ -428,17 +428,8 @@ Public Class S01F_PhieuXuatKho
                 Catch ex As Exception
                     S01M_Kho.o.RollBackTransaction()
                     If Mode = CStatus_Form.Status_Form.Normal_Mode Then
-                        ' AcceptChanges followed by SetAdded turns every row back into a pending
-                        ' insert for the next attempt. SetAdded only works on Unchanged rows, which
-                        ' is why AcceptChanges comes first.
-                        dtInfo.AcceptChanges()
-                        dtInfo.Rows(0).SetAdded()
-                        dtItem.AcceptChanges()
-                        For Each dr As DataRow In dtItem.Rows
-                            If dr.RowState = DataRowState.Deleted Or dr.RowState = DataRowState.Detached Then Continue For
-                            dr.SetAdded()
-                        Next
-                        ' The 1500 ms pause before retrying applies only to new slips.
+                        ' The rows are still pending inserts for the next attempt. The 1500 ms pause
+                        ' before retrying applies only to new slips.
                         Thread.Sleep(1500)
                     End If
 
