@@ -255,7 +255,7 @@ Public Class S01F_BK_PhieuNhapKho
     ''' </summary>
     Private Sub GetList(Optional ByVal Type As Integer = 0)
         Try
-            S01M_Kho.o.Add_NewCommand("S01S_GetList_PhieuNhapKho", sys_ConData.sys_ConData.cmdType.isProcedure)
+            S01M_Kho.o.Add_NewCommand("S01S_GetList_PhieuNhapKho", sys_ConData.sys_ConData.cmdType.StoredProcedure)
             S01M_Kho.o.Add_MyParametersCommand("@TuNgay", SqlDbType.NVarChar, DateForSQL(dTuNgay))
             S01M_Kho.o.Add_MyParametersCommand("@DenNgay", SqlDbType.NVarChar, DateForSQL(dDenNgay))
             S01M_Kho.o.Add_MyParametersCommand("@MaNV", SqlDbType.NVarChar, strMaNV)

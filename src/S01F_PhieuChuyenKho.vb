@@ -252,13 +252,13 @@ Public Class S01F_PhieuChuyenKho
     Private Sub GetData()
         Try
             'Lay thong tin chung
-            S01M_Kho.o.Add_NewCommand("S01S_GetDataInfo_PhieuChuyenKho", CType(sys_ConData.sys_ConData.cmdType.Proc, sys_ConData.sys_ConData.cmdType))
+            S01M_Kho.o.Add_NewCommand("S01S_GetDataInfo_PhieuChuyenKho", sys_ConData.sys_ConData.cmdType.StoredProcedure)
             S01M_Kho.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, strMaPhieu)
             S01M_Kho.o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, lg)
             dtInfo = S01M_Kho.o.ExecCommand_ReturnTable(S01M_Kho.o.Get_NewCommand)
 
             'Lay thong tin chi tiet
-            S01M_Kho.o.Add_NewCommand("S01S_GetDataItem_PhieuChuyenKho", CType(sys_ConData.sys_ConData.cmdType.Proc, sys_ConData.sys_ConData.cmdType))
+            S01M_Kho.o.Add_NewCommand("S01S_GetDataItem_PhieuChuyenKho", sys_ConData.sys_ConData.cmdType.StoredProcedure)
             S01M_Kho.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, strMaPhieu)
             S01M_Kho.o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, lg)
             dtItem = S01M_Kho.o.ExecCommand_ReturnTable(S01M_Kho.o.Get_NewCommand)
@@ -422,10 +422,10 @@ Public Class S01F_PhieuChuyenKho
 
                     ' Copies are written, so the form's rows keep their changes until the commit
                     ' and a rolled-back attempt can be written again.
-                    S01M_Kho.o.Add_NewCommand("select * from S01T_PhieuNXCKho_INFO", CType(sys_ConData.sys_ConData.cmdType.Text, sys_ConData.sys_ConData.cmdType))
+                    S01M_Kho.o.Add_NewCommand("select * from S01T_PhieuNXCKho_INFO", sys_ConData.sys_ConData.cmdType.Text)
                     S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtInfo.Copy)
 
-                    S01M_Kho.o.Add_NewCommand("select * from S01T_PhieuNXCKho_ITEM", CType(sys_ConData.sys_ConData.cmdType.Text, sys_ConData.sys_ConData.cmdType))
+                    S01M_Kho.o.Add_NewCommand("select * from S01T_PhieuNXCKho_ITEM", sys_ConData.sys_ConData.cmdType.Text)
                     S01M_Kho.o.UpdateTable(S01M_Kho.o.Get_NewCommand, dtItem.Copy)
 
 
@@ -466,11 +466,11 @@ Public Class S01F_PhieuChuyenKho
             S01M_Kho.o.BeginTransaction()
 
             ' Voiding only sets Huy=1 on the header and items. No rows are removed.
-            S01M_Kho.o.Add_NewCommand("update S01T_PhieuNXCKho_INFO set Huy=1 where ID1=@ID1 and LoaiNX=2", CType(sys_ConData.sys_ConData.cmdType.Text, sys_ConData.sys_ConData.cmdType))
+            S01M_Kho.o.Add_NewCommand("update S01T_PhieuNXCKho_INFO set Huy=1 where ID1=@ID1 and LoaiNX=2", sys_ConData.sys_ConData.cmdType.Text)
             S01M_Kho.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, txtID1.aaText)
             S01M_Kho.o.ExecCommand_NoReturn(S01M_Kho.o.Get_NewCommand)
 
-            S01M_Kho.o.Add_NewCommand("Update S01T_PhieuNXCKho_ITEM set Huy = 1 where ID1=@ID1 and LoaiNX=2", CType(sys_ConData.sys_ConData.cmdType.Text, sys_ConData.sys_ConData.cmdType))
+            S01M_Kho.o.Add_NewCommand("Update S01T_PhieuNXCKho_ITEM set Huy = 1 where ID1=@ID1 and LoaiNX=2", sys_ConData.sys_ConData.cmdType.Text)
             S01M_Kho.o.Add_MyParametersCommand("@ID1", SqlDbType.NVarChar, txtID1.aaText)
             S01M_Kho.o.ExecCommand_NoReturn(S01M_Kho.o.Get_NewCommand)
 
@@ -510,7 +510,7 @@ Public Class S01F_PhieuChuyenKho
     Public Function GetDataHangHoa(ByVal KhoHang As String, ByVal lang As String, ByVal Type As Integer) As DataTable
         Try
 
-            S01M_Kho.o.Add_NewCommand("S00S_GetDataHangHoa", CType(sys_ConData.sys_ConData.cmdType.Proc, sys_ConData.sys_ConData.cmdType))
+            S01M_Kho.o.Add_NewCommand("S00S_GetDataHangHoa", sys_ConData.sys_ConData.cmdType.StoredProcedure)
             S01M_Kho.o.Add_MyParametersCommand("@KhoHang", SqlDbType.NVarChar, KhoHang)
             S01M_Kho.o.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, lang)
             S01M_Kho.o.Add_MyParametersCommand("@Type", SqlDbType.Int, Type)

@@ -11,10 +11,7 @@ Namespace sys_ConData
 
         Public Enum cmdType
             StoredProcedure
-            isProcedure
-            Proc
             Text
-            isText
         End Enum
 
         ''' <summary>The instance whose transaction is open, so the counters write inside it.</summary>
@@ -43,9 +40,7 @@ Namespace sys_ConData
 
         Public Sub Add_NewCommand(ByVal CommandText As String, ByVal Type As cmdType)
             cmd = New MySqlCommand(CommandText, Connection(), tran)
-            If Type = cmdType.StoredProcedure OrElse Type = cmdType.isProcedure OrElse Type = cmdType.Proc Then
-                cmd.CommandType = CommandType.StoredProcedure
-            End If
+            If Type = cmdType.StoredProcedure Then cmd.CommandType = CommandType.StoredProcedure
         End Sub
 
         Public Sub Add_MyParametersCommand(ByVal Name As String, ByVal Type As SqlDbType, ByVal Value As Object)
