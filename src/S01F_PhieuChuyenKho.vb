@@ -34,11 +34,11 @@ Public Class S01F_PhieuChuyenKho
     Private Sub S01F_PhieuChuyenKho_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             LoadData(0)
-            ' The mode comes from the constructor: AddNew unless a slip code was passed, in which
-            ' case it is View.
-            If Mode = CStatus_Form.Status_Form.AddNew Then
+            ' The mode comes from the constructor: New_Form unless a slip code was passed, in which
+            ' case it is Read_Only.
+            If Mode = CStatus_Form.Status_Form.New_Form Then
                 NewMode()
-            ElseIf Mode = CStatus_Form.Status_Form.View Then
+            ElseIf Mode = CStatus_Form.Status_Form.Read_Only Then
                 ReadOnlyMode()
             End If
 
@@ -404,14 +404,14 @@ Public Class S01F_PhieuChuyenKho
                     S01M_Kho.o.BeginTransaction()
                     ' sdCT is True when the counter supplied ID2 in NewMode. When it is False, the
                     ' user typed ID2 and only ID1 is generated here.
-                    If Mode = CStatus_Form.Status_Form.AddNew And sdCT = True Then
+                    If Mode = CStatus_Form.Status_Form.New_Form And sdCT = True Then
                         ' Fresh ID1 and ID2 are read inside each attempt's transaction. The number
                         ' shown while typing can therefore differ from the one finally saved.
                         dtInfo.Rows(0).Item("ID1") = GetMaDonViCS()
                         dtInfo.Rows(0).Item("ID2") = GetCongTo()
                         txtID1.aaText = dtInfo.Rows(0).Item("ID1")
                         txtID2.aaText = dtInfo.Rows(0).Item("ID2")
-                    ElseIf Mode = CStatus_Form.Status_Form.AddNew And sdCT = False Then
+                    ElseIf Mode = CStatus_Form.Status_Form.New_Form And sdCT = False Then
                         dtInfo.Rows(0).Item("ID1") = GetMaDonViCS()
                         txtID1.aaText = dtInfo.Rows(0).Item("ID1")
                     End If
@@ -431,11 +431,11 @@ Public Class S01F_PhieuChuyenKho
 
                     ' Counters are advanced only after both tables were written and before the
                     ' commit, so a failed attempt never reaches them.
-                    If Mode = CStatus_Form.Status_Form.AddNew And sdCT = True Then
+                    If Mode = CStatus_Form.Status_Form.New_Form And sdCT = True Then
                         'Tang cong to
                         TangMaDVCS()
                         TangCongTo()
-                    ElseIf Mode = CStatus_Form.Status_Form.AddNew And sdCT = False Then
+                    ElseIf Mode = CStatus_Form.Status_Form.New_Form And sdCT = False Then
                         'Tang cong to
                         TangMaDVCS()
                     End If
@@ -448,7 +448,7 @@ Public Class S01F_PhieuChuyenKho
                     Exit Sub
                 Catch ex As Exception
                     S01M_Kho.o.RollBackTransaction()
-                    If Mode = CStatus_Form.Status_Form.AddNew Then
+                    If Mode = CStatus_Form.Status_Form.New_Form Then
                         ' The rows are still Added, so the next attempt inserts them again.
                         Threading.Thread.Sleep(1500)
                     End If
@@ -543,7 +543,7 @@ Public Class S01F_PhieuChuyenKho
             ' returned slip is opened for editing.
             If dtInfo.Rows.Count = 0 Then
                 drInfo = dtInfo.NewRow
-                Mode = CStatus_Form.Status_Form.AddNew
+                Mode = CStatus_Form.Status_Form.New_Form
                 dtInfo.Rows.Add(drInfo)
                 'Gan du lieu mac dinh
                 txtID1.aaText = GetMaDonViCS()
@@ -567,7 +567,7 @@ Public Class S01F_PhieuChuyenKho
                 End If
             ElseIf dtInfo.Rows.Count > 0 Then
                 drInfo = dtInfo.Rows(0)
-                Mode = CStatus_Form.Status_Form.EditMode
+                Mode = CStatus_Form.Status_Form.Edit
                 SetDataControl()
                 SetEnableControl(True)
                 EnableButton(False, True, True, False, False)
@@ -606,7 +606,7 @@ Public Class S01F_PhieuChuyenKho
 
                 drInfo = dtInfo.Rows(0)
 
-                Mode = CStatus_Form.Status_Form.View
+                Mode = CStatus_Form.Status_Form.Read_Only
                 SetDataControl()
                 SetEnableControl(False)
                 EnableButton(True, True, False, True, True)
@@ -622,7 +622,7 @@ Public Class S01F_PhieuChuyenKho
 
     Private Sub EditMode()
         Try
-            Mode = CStatus_Form.Status_Form.EditMode
+            Mode = CStatus_Form.Status_Form.Edit
             SetEnableControl(True)
             txtID2.Enabled = False
             EnableButton(False, True, True, True, False)
@@ -638,8 +638,8 @@ Public Class S01F_PhieuChuyenKho
         EnableButton(True, True, False, True, True)
         txtID2.Enabled = False
 
-        ' ReadOnlyForm is neither AddNew nor EditMode, so closing after a save asks nothing.
-        Mode = CStatus_Form.Status_Form.ReadOnlyForm
+        ' SaveMode is neither New_Form nor Edit, so closing after a save asks nothing.
+        Mode = CStatus_Form.Status_Form.SaveMode
     End Sub
 #End Region
 
@@ -779,7 +779,7 @@ Public Class S01F_PhieuChuyenKho
 
         sec = New sg_Sercurity.sg_Sercurity
         lg = "v"
-        Mode = CStatus_Form.Status_Form.AddNew
+        Mode = CStatus_Form.Status_Form.New_Form
         strMaPhieu = ""
         fCT = New sys_COUNTER.sys_cCounter
         sf = New FormSearch
@@ -796,7 +796,7 @@ Public Class S01F_PhieuChuyenKho
         S01M_Kho.o = objData
         lg = strLang
         strUser = User
-        Mode = CStatus_Form.Status_Form.AddNew
+        Mode = CStatus_Form.Status_Form.New_Form
         strMaPhieu = ""
 
         fCT = New sys_COUNTER.sys_cCounter
@@ -815,7 +815,7 @@ Public Class S01F_PhieuChuyenKho
         lg = strLang
         strUser = User
         ' Passing MaPhieu opens that slip read-only. The other constructors start a new slip.
-        Mode = CStatus_Form.Status_Form.View
+        Mode = CStatus_Form.Status_Form.Read_Only
         fCT = New sys_COUNTER.sys_cCounter
         sf = New FormSearch
 
@@ -827,7 +827,7 @@ Public Class S01F_PhieuChuyenKho
     Private Sub S01F_PhieuChuyenKho_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' A close confirmation is asked for only while a slip is being added or edited. This
         ' includes the close right after a void in edit mode.
-        If Mode = CStatus_Form.Status_Form.AddNew Or Mode = CStatus_Form.Status_Form.EditMode Then
+        If Mode = CStatus_Form.Status_Form.New_Form Or Mode = CStatus_Form.Status_Form.Edit Then
             ' Any language code other than "v" gets the E texts.
             If MessageBox.Show(IIf(lg.ToLower = "v", S01M_Kho.MsgCloseV, S01M_Kho.MsgCloseE), IIf(lg.ToLower = "v", S01M_Kho.MsgTitleV, S01M_Kho.MsgTitleE), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.No Then
                 e.Cancel = True

@@ -35,7 +35,7 @@ Public Class S01F_PhieuXuatKho
         S01_Kho.S01M_Kho.o = New sys_ConData.sys_ConData
         sec = New sg_Sercurity.sg_Sercurity
         lg = "v"
-        Mode = CStatus_Form.Status_Form.Normal_Mode
+        Mode = CStatus_Form.Status_Form.New_Form
         strMaPhieu = ""
         fCT = New sys_COUNTER.sys_cCounter
         sf = New sys_Utility.FormSearch
@@ -49,7 +49,7 @@ Public Class S01F_PhieuXuatKho
         S01_Kho.S01M_Kho.o = objData
         lg = strLang
         strUser = User
-        Mode = CStatus_Form.Status_Form.Normal_Mode
+        Mode = CStatus_Form.Status_Form.New_Form
         strMaPhieu = ""
         fCT = New sys_COUNTER.sys_cCounter
         sf = New sys_Utility.FormSearch
@@ -63,7 +63,7 @@ Public Class S01F_PhieuXuatKho
         S01_Kho.S01M_Kho.o = objData
         lg = strLang
         strUser = User
-        Mode = CStatus_Form.Status_Form.Read_Mode
+        Mode = CStatus_Form.Status_Form.Read_Only
         fCT = New sys_COUNTER.sys_cCounter
         sf = New sys_Utility.FormSearch
         sfKho = New sys_Utility.FormSearch
@@ -75,7 +75,7 @@ Public Class S01F_PhieuXuatKho
         S01_Kho.S01M_Kho.o = objData
         lg = strLang
         strUser = User
-        Mode = CStatus_Form.Status_Form.Normal_Mode
+        Mode = CStatus_Form.Status_Form.New_Form
         strMaPhieu = ""
         fCT = New sys_COUNTER.sys_cCounter
         sf = New sys_Utility.FormSearch
@@ -95,9 +95,9 @@ Public Class S01F_PhieuXuatKho
             ' Any exception during load closes the form. NewMode and ReadOnlyMode show their own
             ' message before rethrowing.
             LoadData(0)
-            If Mode = CStatus_Form.Status_Form.Normal_Mode Then
+            If Mode = CStatus_Form.Status_Form.New_Form Then
                 NewMode()
-            ElseIf Mode = CStatus_Form.Status_Form.Read_Mode Then
+            ElseIf Mode = CStatus_Form.Status_Form.Read_Only Then
                 ReadOnlyMode()
             End If
             sec.aaSet_Control(Me, lg)
@@ -127,7 +127,7 @@ Public Class S01F_PhieuXuatKho
     ' xu ly click Them
     Private Sub btnF3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnF3.Click
         ' NewMode takes the new-slip branch only when the header lookup for this value returns no
-        ' rows. Otherwise it opens the found slip in Edit_Mode.
+        ' rows. Otherwise it opens the found slip in Edit mode.
         strMaPhieu = "Nothing"
         NewMode()
     End Sub
@@ -391,12 +391,12 @@ Public Class S01F_PhieuXuatKho
                     ' both re-read inside this transaction. The number shown in NewMode may
                     ' therefore change on save. When sdCT is False, the user-typed ID2 is kept and
                     ' only ID1 is assigned.
-                    If Mode = CStatus_Form.Status_Form.Normal_Mode And sdCT Then
+                    If Mode = CStatus_Form.Status_Form.New_Form And sdCT Then
                         dtInfo.Rows(0)("ID1") = GetMaDonViCS()
                         dtInfo.Rows(0)("ID2") = GetCongTo()
                         txtID1.aaText = dtInfo.Rows(0)("ID1")
                         txtID2.aaText = dtInfo.Rows(0)("ID2")
-                    ElseIf Mode = CStatus_Form.Status_Form.Normal_Mode And Not sdCT Then
+                    ElseIf Mode = CStatus_Form.Status_Form.New_Form And Not sdCT Then
                         dtInfo.Rows(0)("ID1") = GetMaDonViCS()
                         txtID1.aaText = dtInfo.Rows(0)("ID1")
                     End If
@@ -416,10 +416,10 @@ Public Class S01F_PhieuXuatKho
 
                     ' Counters are advanced only after both tables have been written, and inside
                     ' the same transaction as the writes.
-                    If Mode = CStatus_Form.Status_Form.Normal_Mode And sdCT Then
+                    If Mode = CStatus_Form.Status_Form.New_Form And sdCT Then
                         TangMaDVCS()
                         TangCongTo()
-                    ElseIf Mode = CStatus_Form.Status_Form.Normal_Mode And Not sdCT Then
+                    ElseIf Mode = CStatus_Form.Status_Form.New_Form And Not sdCT Then
                         TangMaDVCS()
                     End If
                     S01M_Kho.o.CommitTransaction()
@@ -427,7 +427,7 @@ Public Class S01F_PhieuXuatKho
                     Exit For
                 Catch ex As Exception
                     S01M_Kho.o.RollBackTransaction()
-                    If Mode = CStatus_Form.Status_Form.Normal_Mode Then
+                    If Mode = CStatus_Form.Status_Form.New_Form Then
                         ' The rows are still pending inserts for the next attempt. The 1500 ms pause
                         ' before retrying applies only to new slips.
                         Thread.Sleep(1500)
@@ -515,7 +515,7 @@ Public Class S01F_PhieuXuatKho
             g.DataSource = dtItem : FormatGrid()
             g.Redraw = True
             If dtInfo.Rows.Count = 0 Then
-                drInfo = dtInfo.NewRow : Mode = CStatus_Form.Status_Form.Normal_Mode : dtInfo.Rows.Add(drInfo)
+                drInfo = dtInfo.NewRow : Mode = CStatus_Form.Status_Form.New_Form : dtInfo.Rows.Add(drInfo)
                 ' ID1 and ID2 are shown from the counters at once. An empty ID2 means the user
                 ' must type it, and sdCT = False tells Save to keep it.
                 txtID1.aaText = GetMaDonViCS() : txtID2.aaText = GetCongTo()
@@ -533,8 +533,8 @@ Public Class S01F_PhieuXuatKho
                     txtID2.Enabled = True : txtID2.Focus() : sdCT = False
                 End If
             ElseIf dtInfo.Rows.Count > 0 Then
-                ' An existing slip opens in Edit_Mode with Add and Save enabled.
-                drInfo = dtInfo.Rows(0) : Mode = CStatus_Form.Status_Form.Edit_Mode : SetDataControl()
+                ' An existing slip opens in Edit mode with Add and Save enabled.
+                drInfo = dtInfo.Rows(0) : Mode = CStatus_Form.Status_Form.Edit : SetDataControl()
                 SetEnableControl(True) : EnableButton(False, True, True, False, False)
                 If txtID2.aaText <> "" Then
                     txtID2.Enabled = False : dtpNgayLap.Focus()
@@ -558,7 +558,7 @@ Public Class S01F_PhieuXuatKho
             g.DataSource = dtItem : FormatGrid()
             g.Redraw = True
             If dtInfo.Rows.Count > 0 Then
-                drInfo = dtInfo.Rows(0) : Mode = CStatus_Form.Status_Form.Read_Mode : SetDataControl()
+                drInfo = dtInfo.Rows(0) : Mode = CStatus_Form.Status_Form.Read_Only : SetDataControl()
                 SetEnableControl(False) : EnableButton(True, True, False, True, True) : txtID2.Enabled = False
             End If
         Catch ex As Exception
@@ -569,7 +569,7 @@ Public Class S01F_PhieuXuatKho
     ' Edit Mode
     Private Sub EditMode()
         Try
-            Mode = CStatus_Form.Status_Form.Edit_Mode
+            Mode = CStatus_Form.Status_Form.Edit
             SetEnableControl(True) : txtID2.Enabled = False : EnableButton(False, True, True, True, False) : cboMaKH.Focus()
         Catch ex As Exception
             MsgBox("Lỗi:" & vbCrLf & ex.Message, , "Thong Bao")
@@ -579,8 +579,8 @@ Public Class S01F_PhieuXuatKho
     ' Save Mode
     Private Sub SaveMode()
         SetEnableControl(False) : EnableButton(True, True, False, True, True) : txtID2.Enabled = False
-        ' Save_Mode leaves the form closable without the unsaved-data prompt.
-        Mode = CStatus_Form.Status_Form.Save_Mode
+        ' SaveMode leaves the form closable without the unsaved-data prompt.
+        Mode = CStatus_Form.Status_Form.SaveMode
     End Sub
 #End Region
     ' G AfterAddRow
@@ -711,9 +711,9 @@ Public Class S01F_PhieuXuatKho
 
 
     Private Sub S01F_PhieuXuatKho_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Only Normal_Mode and Edit_Mode ask before closing. Read_Mode and Save_Mode close without
+        ' Only New_Form and Edit ask before closing. Read_Only and SaveMode close without
         ' asking.
-        If (Mode = CStatus_Form.Status_Form.Normal_Mode Or Mode = CStatus_Form.Status_Form.Edit_Mode) Then
+        If (Mode = CStatus_Form.Status_Form.New_Form Or Mode = CStatus_Form.Status_Form.Edit) Then
             If MessageBox.Show(IIf(lg.ToLower = "v", S01M_Kho.MsgCloseV, S01M_Kho.MsgCloseE), IIf(lg.ToLower = "v", S01M_Kho.MsgTitleV, S01M_Kho.MsgTitleE), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then e.Cancel = True
         End If
     End Sub

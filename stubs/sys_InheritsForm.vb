@@ -42,20 +42,12 @@ Namespace sys_InheritsForm
     End Class
 
     Public Class CStatus_Form
-        ''' <summary>The screen modes; each voucher form uses its own names for them.</summary>
+        ''' <summary>The screen modes of the voucher forms.</summary>
         Public Enum Status_Form
             New_Form
             Read_Only
             Edit
             SaveMode
-            Normal_Mode
-            Read_Mode
-            Edit_Mode
-            Save_Mode
-            AddNew
-            View
-            EditMode
-            ReadOnlyForm
         End Enum
     End Class
 End Namespace
