@@ -122,12 +122,12 @@ Public Class S01F_BK_PhieuChuyenKho
                 nRow = nRow + 1
             Next
             ' The date range always uses dd/MM/yyyy, not FormatDate.
-            S01_Kho.S01M_Kho.tmp.XuatDuLieu(S01_Kho.S01M_Kho.oExcel, S01_Kho.S01M_Kho.wBook, S01_Kho.S01M_Kho.wSheets, "Từ ngày: " & Format(dTuNgay, "dd/MM/yyyy") & " đến ngày: " & Format(dDenNgay, "dd/MM/yyyy"), 4, 0, , , , , , sys_ExportExcel.sys_ExportExcel.isTextAlign.Text_Right)
+            S01_Kho.S01M_Kho.tmp.XuatDuLieu(S01_Kho.S01M_Kho.oExcel, S01_Kho.S01M_Kho.wBook, S01_Kho.S01M_Kho.wSheets, "Từ ngày: " & Format(dTuNgay, "dd/MM/yyyy") & " đến ngày: " & Format(dDenNgay, "dd/MM/yyyy"), 4, 0, , , , , , sys_ExportExcel.sys_ExportExcel.isTextAlign.Right)
             ' The header in rows 0 to 2 is written only when company info is returned.
             If dtCompany.Rows.Count > 0 Then
-                S01_Kho.S01M_Kho.tmp.XuatDuLieu(S01_Kho.S01M_Kho.oExcel, S01_Kho.S01M_Kho.wBook, S01_Kho.S01M_Kho.wSheets, dtCompany.Rows(0)("CompanyName"), 0, 0, 0, 1, , , , sys_ExportExcel.sys_ExportExcel.isTextAlign.Text_Left, , True)
-                S01_Kho.S01M_Kho.tmp.XuatDuLieu(S01_Kho.S01M_Kho.oExcel, S01_Kho.S01M_Kho.wBook, S01_Kho.S01M_Kho.wSheets, dtCompany.Rows(0)("CompanyAddress"), 1, 0, 1, 1, , , , sys_ExportExcel.sys_ExportExcel.isTextAlign.Text_Center, , True)
-                S01_Kho.S01M_Kho.tmp.XuatDuLieu(S01_Kho.S01M_Kho.oExcel, S01_Kho.S01M_Kho.wBook, S01_Kho.S01M_Kho.wSheets, dtCompany.Rows(0)("Tel"), 2, 0, 2, 1, , , , sys_ExportExcel.sys_ExportExcel.isTextAlign.Text_Center, , True)
+                S01_Kho.S01M_Kho.tmp.XuatDuLieu(S01_Kho.S01M_Kho.oExcel, S01_Kho.S01M_Kho.wBook, S01_Kho.S01M_Kho.wSheets, dtCompany.Rows(0)("CompanyName"), 0, 0, 0, 1, , , , sys_ExportExcel.sys_ExportExcel.isTextAlign.Left, , True)
+                S01_Kho.S01M_Kho.tmp.XuatDuLieu(S01_Kho.S01M_Kho.oExcel, S01_Kho.S01M_Kho.wBook, S01_Kho.S01M_Kho.wSheets, dtCompany.Rows(0)("CompanyAddress"), 1, 0, 1, 1, , , , sys_ExportExcel.sys_ExportExcel.isTextAlign.Center, , True)
+                S01_Kho.S01M_Kho.tmp.XuatDuLieu(S01_Kho.S01M_Kho.oExcel, S01_Kho.S01M_Kho.wBook, S01_Kho.S01M_Kho.wSheets, dtCompany.Rows(0)("Tel"), 2, 0, 2, 1, , , , sys_ExportExcel.sys_ExportExcel.isTextAlign.Center, , True)
             End If
             ' Releases the Excel objects before the temporary files in Data are deleted. A failed
             ' delete is ignored.

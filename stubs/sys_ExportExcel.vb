@@ -13,9 +13,7 @@ Namespace sys_ExportExcel
             General
             Left
             Center
-            Text_Left
-            Text_Center
-            Text_Right
+            Right
         End Enum
 
         Private ReadOnly numFormat As String = "#,##0.##"
@@ -115,9 +113,9 @@ Namespace sys_ExportExcel
                 st.CloneStyleFrom(cell.CellStyle)
                 If fmt <> "" Then st.DataFormat = book.CreateDataFormat().GetFormat(fmt)
                 Select Case align
-                    Case isTextAlign.Left, isTextAlign.Text_Left : st.Alignment = HorizontalAlignment.Left
-                    Case isTextAlign.Center, isTextAlign.Text_Center : st.Alignment = HorizontalAlignment.Center
-                    Case isTextAlign.Text_Right : st.Alignment = HorizontalAlignment.Right
+                    Case isTextAlign.Left : st.Alignment = HorizontalAlignment.Left
+                    Case isTextAlign.Center : st.Alignment = HorizontalAlignment.Center
+                    Case isTextAlign.Right : st.Alignment = HorizontalAlignment.Right
                 End Select
                 If bold OrElse size > 0 OrElse italic Then
                     Dim f As IFont = book.CreateFont()
