@@ -19,7 +19,7 @@ Public Class S01F_BK_PhieuChuyenKho
     Private Sub S01F_BK_PhieuChuyenKho_aaSaveFormatGrids(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.aaSaveFormatGrids
         SaveFormatGrid(Me.g, "S01F_BK_PhieuChuyenKho.g")
     End Sub
-    Private Sub S04F_BK_HoaDonBanSi_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub S01F_BK_PhieuChuyenKho_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Replaces the security object passed to the constructor. Dialogs and editors opened
             ' later get this new one.

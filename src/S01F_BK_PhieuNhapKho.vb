@@ -36,7 +36,7 @@ Public Class S01F_BK_PhieuNhapKho
     Private Sub S01F_BK_PhieuNhapKho_aaSaveFormatGrids(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.aaSaveFormatGrids
         SaveFormatGrid(g, "S01F_BK_PhieuNhapKho.g")
     End Sub
-    Private Sub S04F_BK_HoaDonBanSi_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub S01F_BK_PhieuNhapKho_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             sec = New sg_Sercurity.sg_Sercurity(Me.strUser, "v")
 

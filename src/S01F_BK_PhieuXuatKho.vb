@@ -1,6 +1,6 @@
-Imports sys_COUNTER.sys_Coutenr
+Imports sys_COUNTER.sys_cCounter
 Imports sys_Utility.sys_Utility
-Imports S00_DanhMuc.S00_DanhMuc
+Imports S00_DanhMuc.S00C_DanhMuc
 Imports sys_ExportExcel.sys_ExportExcel
 
 Public Class S01F_BK_PhieuXuatKho
@@ -11,7 +11,7 @@ Public Class S01F_BK_PhieuXuatKho
         ' This key must match the one used in FormatGrid so the saved layout is reloaded.
         SaveFormatGrid(g, "S01F_BK_PhieuXuatKho.g")
     End Sub
-    Private Sub S04F_BK_HoaDonBanSi_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub S01F_BK_PhieuXuatKho_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             sec = New sg_Sercurity.sg_Sercurity(strUser, "v")
             sec.aaSet_Control(Me, lg)

@@ -20,7 +20,7 @@ Public Class S01F_DKL_PhieuChuyenKho
     ''' Raised on every close, including Esc and the close after a failed load, so handlers must
     ''' check bFind. KhoNhap is passed before KhoXuat.
     ''' </summary>
-    Private Sub S00F_DKL_BangGia_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub S01F_DKL_PhieuChuyenKho_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Me.Cursor = Cursors.WaitCursor
         RaiseEvent aaEventFinding(dtpTuNgay.aaValue, dtpDenNgay.aaValue, cboMaNV.aaValueCode, txtMaPhieu.aaText, cboKhoNhap.aaValueCode, cboKhoXuat.aaValueCode, cboNhomHang.aaValueCode, cboMaHang.aaValueCode, find)
         Me.Cursor = Cursors.Default

@@ -23,7 +23,7 @@ Public Class S01F_DKL_PhieuNhapKho
     ''' Every close path raises aaEventFinding, including Nhận, Bỏ qua, Esc and a failed load, so
     ''' the caller always receives the criteria together with find.
     ''' </summary>
-    Private Sub S00F_DKL_BangGia_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub S01F_DKL_PhieuNhapKho_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         RaiseEvent aaEventFinding(dtpTuNgay.aaValue, dtpDenNgay.aaValue, CStr(cboMaNV.aaValueCode), txtMaPhieu.aaText, CStr(cboMaKho.aaValueCode), CStr(cboNhomHang.aaValueCode), CStr(cboMaHang.aaValueCode), find)
         Me.Cursor = System.Windows.Forms.Cursors.Default

@@ -25,7 +25,7 @@ Public Class S01F_DKL_PhieuXuatKho
         Me.Close()
     End Sub
 
-    Private Sub S00F_DKL_BangGia_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub S01F_DKL_PhieuXuatKho_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Me.Cursor = Cursors.WaitCursor
         ' This runs on every close, including a failed load, so the caller always gets the
         ' criteria; the flag tells confirm from cancel.
