@@ -190,16 +190,16 @@ Public Class S01F_BK_PhieuNhapKho
 
             ' If an editor with the same name is open, it is activated and this receipt ID is not
             ' loaded. g_DoubleClick repeats this logic, so keep the two in step.
-            Dim G1 As New S01F_PhieuNhapKho(g.Item(g.Row, "ID1").ToString, S01M_Kho.o, sec, lg, Me.strUser)
-            S01M_Kho.CheckFormIsLoad(G1)
+            Dim objform As New S01F_PhieuNhapKho(g.Item(g.Row, "ID1").ToString, S01M_Kho.o, sec, lg, Me.strUser)
+            S01M_Kho.CheckFormIsLoad(objform)
         Catch ex As Exception
             MsgBox("Lỗi: " & vbCrLf & ex.Message, , "Thong Bao")
         End Try
     End Sub
     Private Sub btnF3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnF3.Click
         Try
-            Dim G1 As New S01F_PhieuNhapKho(S01M_Kho.o, sec, lg, Me.strUser)
-            S01M_Kho.CheckFormIsLoad(G1)
+            Dim objform As New S01F_PhieuNhapKho(S01M_Kho.o, sec, lg, Me.strUser)
+            S01M_Kho.CheckFormIsLoad(objform)
         Catch ex As Exception
             MsgBox("Lỗi: " & vbCrLf & ex.Message, , "Thong Bao")
         End Try
@@ -309,8 +309,8 @@ Public Class S01F_BK_PhieuNhapKho
             If g.Row <= 0 Then Return
             If g.Item(g.Row, "ID1") = "" Then Return
 
-            Dim G1 As New S01F_PhieuNhapKho(g.Item(g.Row, "ID1").ToString, S01M_Kho.o, sec, lg, Me.strUser)
-            S01M_Kho.CheckFormIsLoad(G1)
+            Dim objform As New S01F_PhieuNhapKho(g.Item(g.Row, "ID1").ToString, S01M_Kho.o, sec, lg, Me.strUser)
+            S01M_Kho.CheckFormIsLoad(objform)
         Catch ex As Exception
             MsgBox("Lỗi: " & vbCrLf & ex.Message, , "Thong Bao")
         End Try

@@ -85,8 +85,8 @@ Public Class S01F_DKL_PhieuNhapKho
             dtpTuNgay.aaValue = New Date(Now.Year, Now.Month, 1)
             dtpDenNgay.aaValue = Now
             ' Load Combobox Ma NV lap
-            Dim rdr As New S00C_DanhMuc(S01M_Kho.o, lg)
-            Dim dtbMaNV As DataTable = rdr.GetCodeName_NhanVien()
+            Dim objDM As New S00C_DanhMuc(S01M_Kho.o, lg)
+            Dim dtbMaNV As DataTable = objDM.GetCodeName_NhanVien()
             Dim dtrMaNV As DataRow
             dtrMaNV = dtbMaNV.NewRow
             dtrMaNV("Code") = ""
@@ -96,7 +96,7 @@ Public Class S01F_DKL_PhieuNhapKho
             cboMaNV.aaDataSource = dtbMaNV
 
             ' Load Combobox Ma Kho
-            Dim dtbMaKho As DataTable = rdr.GetCodeName_KhoHang()
+            Dim dtbMaKho As DataTable = objDM.GetCodeName_KhoHang()
             Dim dtrMaKho As DataRow
             dtrMaKho = dtbMaKho.NewRow
             dtrMaKho("Code") = ""
@@ -106,7 +106,7 @@ Public Class S01F_DKL_PhieuNhapKho
 
 
             ' Load Combobox NHOM
-            Dim dtbNhomHang As DataTable = rdr.GetCodeName_NhomHang()
+            Dim dtbNhomHang As DataTable = objDM.GetCodeName_NhomHang()
             Dim dtrNhomHang As DataRow
             dtrNhomHang = dtbNhomHang.NewRow
             dtrNhomHang("Code") = ""
@@ -118,7 +118,7 @@ Public Class S01F_DKL_PhieuNhapKho
             cboNhomHang.aaSelectIndex = 0
 
             ' Load Combobox Ma Hang
-            Dim dtbMaHang As DataTable = rdr.GetCodeName_HangHoa_NVL()
+            Dim dtbMaHang As DataTable = objDM.GetCodeName_HangHoa_NVL()
             Dim dtrMaHang As DataRow
             dtrMaHang = dtbMaHang.NewRow
             dtrMaHang("Code") = ""

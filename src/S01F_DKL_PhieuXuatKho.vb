@@ -85,21 +85,21 @@ Public Class S01F_DKL_PhieuXuatKho
             ' to the current time.
             Me.dtpTuNgay.aaValue = New Date(Now.Year, Now.Month, 1)
             Me.dtpDenNgay.aaValue = Now()
-            Dim o As New S00C_DanhMuc(S01M_Kho.o, lg)
+            Dim objDM As New S00C_DanhMuc(S01M_Kho.o, lg)
 
-            Dim dt_NV As DataTable = o.GetCodeName_NhanVien
+            Dim dt_NV As DataTable = objDM.GetCodeName_NhanVien
             Dim row_NV As DataRow = dt_NV.NewRow
             ' A blank row at index 0 lets a criterion stay empty, and then its code is passed back
             ' as "".
             row_NV.Item("Code") = "" : row_NV.Item("Name") = ""
             dt_NV.Rows.InsertAt(row_NV, 0) : cboMaNV.aaDataSource = dt_NV
 
-            Dim dt_Kho As DataTable = o.GetCodeName_KhoHang
+            Dim dt_Kho As DataTable = objDM.GetCodeName_KhoHang
             Dim row_Kho As DataRow = dt_Kho.NewRow
             row_Kho.Item("Code") = "" : row_Kho.Item("Name") = ""
             dt_Kho.Rows.InsertAt(row_Kho, 0) : cboMaKho.aaDataSource = dt_Kho
 
-            Dim dt_NH As DataTable = o.GetCodeName_NhomHang
+            Dim dt_NH As DataTable = objDM.GetCodeName_NhomHang
             Dim row_NH As DataRow = dt_NH.NewRow
             row_NH.Item("Code") = "" : row_NH.Item("Name") = ""
             dt_NH.Rows.InsertAt(row_NH, 0) : cboNhomHang.aaDataSource = dt_NH
@@ -108,7 +108,7 @@ Public Class S01F_DKL_PhieuXuatKho
             cboNhomHang.aaSelectIndex = 0
 
             ' ============ Mat hang
-            Dim dt_MH As DataTable = o.GetCodeName_HangHoa_NVL
+            Dim dt_MH As DataTable = objDM.GetCodeName_HangHoa_NVL
             Dim row_MH As DataRow = dt_MH.NewRow
             row_MH.Item("Code") = "" : row_MH.Item("Name") = ""
             dt_MH.Rows.InsertAt(row_MH, 0) : cboMaHang.aaDataSource = dt_MH

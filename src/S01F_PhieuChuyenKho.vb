@@ -152,15 +152,15 @@ Public Class S01F_PhieuChuyenKho
             Dim dtItem As DataTable = Me.dtItem.Copy
             Dim dtCompany As DataTable = S01M_Kho.GetCompanyInfo(0)
 
-            Dim drSuppier As DataRow
+            Dim drThamSo As DataRow
             Dim dt As New DataTable
             dt.Columns.Add("FormatDate")
             dt.Columns.Add("FormatNumReport")
 
-            drSuppier = dt.NewRow
-            drSuppier("FormatDate") = S01M_Kho.FormatDate
-            drSuppier("FormatNumReport") = S01M_Kho.formatNumReport
-            dt.Rows.Add(drSuppier)
+            drThamSo = dt.NewRow
+            drThamSo("FormatDate") = S01M_Kho.FormatDate
+            drThamSo("FormatNumReport") = S01M_Kho.formatNumReport
+            dt.Rows.Add(drThamSo)
 
             ' The table names Info, Item, Company and ThamSo are what the report receives.
             dt.TableName = "ThamSo"
@@ -209,26 +209,26 @@ Public Class S01F_PhieuChuyenKho
     Private Sub LoadData(ByVal Type As Integer)
         Try
 
-            Dim f As New S00_DanhMuc.S00C_DanhMuc(S01M_Kho.o, lg)
+            Dim objDM As New S00_DanhMuc.S00C_DanhMuc(S01M_Kho.o, lg)
 
 
             'Ma Khach Hang
-            Dim dt1 As DataTable = f.GetCodeName_DoiTuong
+            Dim dt1 As DataTable = objDM.GetCodeName_DoiTuong
             cboMaKH.aaDataSource = dt1
 
             'Lay tham so dinh dang
-            S01M_Kho.FormatDate = f.GetThamSoHeThong("FormatDate")
-            S01M_Kho.formatNumReport = f.GetThamSoHeThong("FormatNumReport")
+            S01M_Kho.FormatDate = objDM.GetThamSoHeThong("FormatDate")
+            S01M_Kho.formatNumReport = objDM.GetThamSoHeThong("FormatNumReport")
 
             'Ma Nhan Vien
-            Dim dt As DataTable = f.GetCodeName_NhanVien
+            Dim dt As DataTable = objDM.GetCodeName_NhanVien
             cboMaNV.aaDataSource = dt
 
             'kho Nhap
-            cboKhoNhap.aaDataSource = f.GetCodeName_KhoHang
+            cboKhoNhap.aaDataSource = objDM.GetCodeName_KhoHang
 
             'kho Xuat
-            cboKhoXuat.aaDataSource = f.GetCodeName_KhoHang
+            cboKhoXuat.aaDataSource = objDM.GetCodeName_KhoHang
 
             'Hang hoa
             dtHangHoa = GetDataHangHoa("", lg, 0)
@@ -394,12 +394,12 @@ Public Class S01F_PhieuChuyenKho
 
     Private Sub Save()
         Try
-            Dim LanCuoc As Integer = 3
+            Dim imaxReload As Integer = 3
             Dim j As Integer
 
             ' Up to four attempts (j = 0 to 3). A failure rolls back, and in add mode waits 1.5 s
             ' before the next try, so the final error surfaces after about 6 s.
-            For j = 0 To LanCuoc
+            For j = 0 To imaxReload
                 Try
                     S01M_Kho.o.BeginTransaction()
                     ' sdCT is True when the counter supplied ID2 in NewMode. When it is False, the
@@ -453,7 +453,7 @@ Public Class S01F_PhieuChuyenKho
                         Threading.Thread.Sleep(1500)
                     End If
                     ' Only the last attempt's error is rethrown; earlier errors are dropped.
-                    If j = LanCuoc Then Throw ex
+                    If j = imaxReload Then Throw ex
                 End Try
             Next
         Catch ex As Exception

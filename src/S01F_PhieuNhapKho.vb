@@ -902,10 +902,10 @@ Public Class S01F_PhieuNhapKho
 
     Private Sub btnImportDuLieu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImportDuLieu.Click
         Try
-            Dim dr, drKho As DataRow : Dim DtKho As DataTable
+            Dim dr, drImport As DataRow : Dim dtImport As DataTable
             Dim exExcel As New sys_ExportExcel.sys_ExportExcel
             Dim exApp As New Excel.Application
-            Dim DocTuViTri As String = "" : Dim DocDenViTri As String = "" : Dim ExRangeEx As String
+            Dim DocTuViTri As String = "" : Dim DocDenViTri As String = "" : Dim ExcelRange As String
             Dim rownum As Integer = 0
 
             If cboSheet.aaValueCode.ToString.Trim().Length = 0 Then
@@ -921,24 +921,24 @@ Public Class S01F_PhieuNhapKho
             DocDenViTri = txtDocDenViTri.aaText
             ' The two positions are joined into one sheet range, e.g. "A2" and "F20" give
             ' "A2:F20".
-            ExRangeEx = DocTuViTri + ":" + DocDenViTri
-            DtKho = New DataTable
-            DtKho = exExcel.GetSheetData(txtDuongDan.aaText, cboSheet.aaValueCode, ExRangeEx).Tables(0)
+            ExcelRange = DocTuViTri + ":" + DocDenViTri
+            dtImport = New DataTable
+            dtImport = exExcel.GetSheetData(txtDuongDan.aaText, cboSheet.aaValueCode, ExcelRange).Tables(0)
             ' The sheet must have columns named MaHang, TenHang, SoLuong, GiaVon, ThanhTien and
             ' GhiChu. Every imported line goes to the first default warehouse, if there is one.
-            For Each drKho In DtKho.Rows
+            For Each drImport In dtImport.Rows
                 dr = dtItem.NewRow
                 dr("ID1") = txtID1.aaText
-                dr("MaHang") = drKho("MaHang")
-                dr("TenHang") = drKho("TenHang")
+                dr("MaHang") = drImport("MaHang")
+                dr("TenHang") = drImport("TenHang")
                 If dtKhoMacDinh.Rows.Count > 0 Then
                     dr("MaKho") = dtKhoMacDinh.Rows(0)("Code")
                     dr("TenKho") = dtKhoMacDinh.Rows(0)("Name")
                 End If
-                dr("SoLuong") = drKho("SoLuong")
-                dr("GiaVon") = drKho("GiaVon")
-                dr("ThanhTien") = drKho("ThanhTien")
-                dr("GhiChu") = drKho("GhiChu")
+                dr("SoLuong") = drImport("SoLuong")
+                dr("GiaVon") = drImport("GiaVon")
+                dr("ThanhTien") = drImport("ThanhTien")
+                dr("GhiChu") = drImport("GhiChu")
                 dr("STTien") = 0
                 dr("Huy") = 0
                 dtItem.Rows.Add(dr)
@@ -949,15 +949,15 @@ Public Class S01F_PhieuNhapKho
         End Try
 
     End Sub
-    Dim kt As Boolean = False
+    Dim isDragging As Boolean = False
     Private panImport_x, panImport_y As Integer
     Private Sub panImport_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles panImport.MouseDown
-        kt = True
+        isDragging = True
         panImport_y = e.Y
         panImport_x = e.X
     End Sub
     Private Sub panImport_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles panImport.MouseMove
-        If kt Then
+        If isDragging Then
             ' The panel moves by the distance from the grab point. Pressed at (10,5) and moved to
             ' (14,9), it shifts 4 right and 4 down.
             sender.Top += e.Y - panImport_y
@@ -966,6 +966,6 @@ Public Class S01F_PhieuNhapKho
     End Sub
 
     Private Sub panImport_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles panImport.MouseUp
-        kt = False
+        isDragging = False
     End Sub
 End Class
