@@ -89,7 +89,7 @@ Public Class S01F_DKL_PhieuChuyenKho
             Me.dtpDenNgay.aaValue = Now
             Dim objDM As New S00_DanhMuc.S00C_DanhMuc(o, lg)
             '
-            Dim _dtNV As DataTable = CType(objDM.GetCodeName_NhanVien, DataTable)
+            Dim _dtNV As DataTable = objDM.GetCodeName_NhanVien
             Dim dr As DataRow
             dr = _dtNV.NewRow
             dr("Code") = ""
@@ -100,7 +100,7 @@ Public Class S01F_DKL_PhieuChuyenKho
             Me.cboMaNV.aaDataSource = _dtNV
             Me.cboMaNV.aaSelectIndex = 0
             '
-            Dim _dtKhoNhap As DataTable = CType(objDM.GetCodeName_KhoHang, DataTable)
+            Dim _dtKhoNhap As DataTable = objDM.GetCodeName_KhoHang
             Dim drKN As DataRow
             drKN = _dtKhoNhap.NewRow
             drKN("Code") = ""
@@ -109,7 +109,7 @@ Public Class S01F_DKL_PhieuChuyenKho
             Me.cboKhoNhap.aaDataSource = _dtKhoNhap
             Me.cboKhoNhap.aaSelectIndex = 0
             '
-            Dim _dtKhoXuat As DataTable = CType(objDM.GetCodeName_KhoHang, DataTable)
+            Dim _dtKhoXuat As DataTable = objDM.GetCodeName_KhoHang
             Dim drKX As DataRow
             drKX = _dtKhoXuat.NewRow
             drKX("Code") = ""
@@ -117,7 +117,7 @@ Public Class S01F_DKL_PhieuChuyenKho
             _dtKhoXuat.Rows.InsertAt(drKX, 0)
             Me.cboKhoXuat.aaDataSource = _dtKhoXuat
             '
-            Dim _dtNhom As DataTable = CType(objDM.GetCodeName_NhomHang, DataTable)
+            Dim _dtNhom As DataTable = objDM.GetCodeName_NhomHang
             Dim drN As DataRow
             drN = _dtNhom.NewRow
             drN("Code") = ""
@@ -126,7 +126,7 @@ Public Class S01F_DKL_PhieuChuyenKho
             Me.cboNhomHang.aaDataSource = _dtNhom
             Me.cboNhomHang.aaSelectIndex = 0
             '
-            Dim _dt As DataTable = CType(objDM.GetCodeName_HangHoa_NVL, DataTable)
+            Dim _dt As DataTable = objDM.GetCodeName_HangHoa_NVL
             Dim dr1 As DataRow
             dr1 = _dt.NewRow
             dr1("Code") = ""

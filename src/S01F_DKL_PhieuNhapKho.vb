@@ -25,7 +25,7 @@ Public Class S01F_DKL_PhieuNhapKho
     ''' </summary>
     Private Sub S01F_DKL_PhieuNhapKho_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-        RaiseEvent aaEventFinding(dtpTuNgay.aaValue, dtpDenNgay.aaValue, CStr(cboMaNV.aaValueCode), txtMaPhieu.aaText, CStr(cboMaKho.aaValueCode), CStr(cboNhomHang.aaValueCode), CStr(cboMaHang.aaValueCode), find)
+        RaiseEvent aaEventFinding(dtpTuNgay.aaValue, dtpDenNgay.aaValue, cboMaNV.aaValueCode, txtMaPhieu.aaText, cboMaKho.aaValueCode, cboNhomHang.aaValueCode, cboMaHang.aaValueCode, find)
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
 

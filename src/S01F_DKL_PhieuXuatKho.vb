@@ -63,7 +63,7 @@ Public Class S01F_DKL_PhieuXuatKho
     Private Sub S01F_DKL_PhieuXuatKho_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             LoadData()
-            sec.aaSet_Control(CType(Me, Form), lg)
+            sec.aaSet_Control(Me, lg)
         Catch ex As Exception
             ' Any load failure closes the dialog, which still raises aaEventFinding with the
             ' current find value.

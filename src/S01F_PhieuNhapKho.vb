@@ -212,9 +212,9 @@ Public Class S01F_PhieuNhapKho
             Dim drReport As DataRow
             Dim dsReport As DataSet
 
-            Dim dtInfo_Report As New DataTable
-            Dim dtItem_Report As New DataTable
-            Dim dtCompany_Report As New DataTable
+            Dim dtInfo_Report As DataTable
+            Dim dtItem_Report As DataTable
+            Dim dtCompany_Report As DataTable
 
             ' The report gets copies, so renaming tables to Info, Item and Company does not rename
             ' the form's own tables.
@@ -838,7 +838,6 @@ Public Class S01F_PhieuNhapKho
     Private Sub sfKho_aaItemSelected(ByVal dr As System.Data.DataRow, ByVal Multi As Boolean) Handles sfKho.aaItemSelected
         Try
             If Multi = False Then
-                Dim drNew As DataRow = dtItem.NewRow
                 g.Editor.Text = dr("Code")
                 g.Item(g.Row, "TenKho") = dr("Name")
                 g.Item(g.Row, "ID1") = txtID1.aaText
@@ -884,14 +883,12 @@ Public Class S01F_PhieuNhapKho
             openFileDlg.Filter = "File Excel Excel|*.xls"
             openFileDlg.DefaultExt = "xls"
             openFileDlg.RestoreDirectory = True
-            Dim FilePath As String = ""
             If openFileDlg.ShowDialog = Windows.Forms.DialogResult.OK Then
                 txtDuongDan.aaText = openFileDlg.FileName
             End If
             ' If the dialog is cancelled, an earlier path stays, and its sheet list is read again.
             If txtDuongDan.aaText.Trim.Length = 0 Then Exit Sub
             Dim dt As DataTable
-            dt = New DataTable
             Dim exExcel As New sys_ExportExcel.sys_ExportExcel
             dt = exExcel.GetDSSheetExcel(txtDuongDan.aaText).Tables(0)
             cboSheet.aaDataSource = dt
@@ -904,9 +901,7 @@ Public Class S01F_PhieuNhapKho
         Try
             Dim dr, drImport As DataRow : Dim dtImport As DataTable
             Dim exExcel As New sys_ExportExcel.sys_ExportExcel
-            Dim exApp As New Excel.Application
             Dim DocTuViTri As String = "" : Dim DocDenViTri As String = "" : Dim ExcelRange As String
-            Dim rownum As Integer = 0
 
             If cboSheet.aaValueCode.ToString.Trim().Length = 0 Then
                 MessageBox.Show("Bạn chưa chọn sheet Excel cần import.", "Thong Bao", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -922,7 +917,6 @@ Public Class S01F_PhieuNhapKho
             ' The two positions are joined into one sheet range, e.g. "A2" and "F20" give
             ' "A2:F20".
             ExcelRange = DocTuViTri + ":" + DocDenViTri
-            dtImport = New DataTable
             dtImport = exExcel.GetSheetData(txtDuongDan.aaText, cboSheet.aaValueCode, ExcelRange).Tables(0)
             ' The sheet must have columns named MaHang, TenHang, SoLuong, GiaVon, ThanhTien and
             ' GhiChu. Every imported line goes to the first default warehouse, if there is one.

@@ -175,9 +175,9 @@ Public Class S01F_PhieuXuatKho
         Try
             Dim dr As DataRow
             Dim ds As DataSet
-            Dim dtInfoOP As New DataTable
-            Dim dtItemOP As New DataTable
-            Dim dtCompany As New DataTable
+            Dim dtInfoOP As DataTable
+            Dim dtItemOP As DataTable
+            Dim dtCompany As DataTable
             dtInfoOP = GetReport_PhieuXuatKho(S01M_Kho.o, txtID1.aaText, lg, 0)
             ' The print header is read from the database by ID1, while the items come from the
             ' grid's table, so unsaved lines are printed too. Copying is needed because a

@@ -47,10 +47,8 @@ Partial Public Class S01M_Kho
     ''' </summary>
     Public Shared Function GetCompanyInfo(Optional ByVal Type As Integer = 0) As DataTable
         o.Add_NewCommand("SOF_GetInfoCompany", sys_ConData.sys_ConData.cmdType.StoredProcedure)
-        o.Add_MyParametersCommand("@Type", SqlDbType.Int, CInt(Type))
-        Dim dtReturn As DataTable
-        dtReturn = o.ExecCommand_ReturnTable(o.get_NewCommand)
-        Return dtReturn
+        o.Add_MyParametersCommand("@Type", SqlDbType.Int, Type)
+        Return o.ExecCommand_ReturnTable(o.Get_NewCommand)
     End Function
 
     ''' <summary>
@@ -101,7 +99,7 @@ Partial Public Class S01M_Kho
 
     End Function
     Public Shared Function GetEmpID_byUser(ByVal obj As sys_ConData.sys_ConData, ByVal strUser As String, ByVal lg As String) As String
-        Dim mytb As New DataTable
+        Dim mytb As DataTable
         obj.Add_NewCommand("S00S_GetEmpID_ByUser", sys_ConData.sys_ConData.cmdType.StoredProcedure)
         obj.Add_MyParametersCommand("@UserID", SqlDbType.NVarChar, strUser)
         obj.Add_MyParametersCommand("@lang", SqlDbType.NVarChar, lg)
