@@ -146,10 +146,10 @@ Public Class S01F_PhieuChuyenKho
         Try
             ' The header is re-read by ID1 for the report, so unsaved header edits do not print.
             ' Items, however, come from the in-memory grid.
-            Dim dtInfo As DataTable = S01M_Kho.GetReport_PhieuChuyenKho(S01M_Kho.o, txtID1.aaText, lg, 0)
+            Dim dtInfo_Report As DataTable = S01M_Kho.GetReport_PhieuChuyenKho(S01M_Kho.o, txtID1.aaText, lg, 0)
             ' The form's table is copied because a DataTable can belong to only one DataSet, and
             ' because renaming it "Item" would otherwise rename dtItem itself.
-            Dim dtItem As DataTable = Me.dtItem.Copy
+            Dim dtItem_Report As DataTable = dtItem.Copy
             Dim dtCompany As DataTable = S01M_Kho.GetCompanyInfo(0)
 
             Dim drThamSo As DataRow
@@ -164,13 +164,13 @@ Public Class S01F_PhieuChuyenKho
 
             ' The table names Info, Item, Company and ThamSo are what the report receives.
             dt.TableName = "ThamSo"
-            dtInfo.TableName = "Info"
-            dtItem.TableName = "Item"
+            dtInfo_Report.TableName = "Info"
+            dtItem_Report.TableName = "Item"
             dtCompany.TableName = "Company"
 
             Dim ds As New DataSet
-            ds.Tables.Add(dtInfo)
-            ds.Tables.Add(dtItem)
+            ds.Tables.Add(dtInfo_Report)
+            ds.Tables.Add(dtItem_Report)
             ds.Tables.Add(dtCompany)
             ds.Tables.Add(dt)
 
