@@ -200,7 +200,7 @@ Public Class S01F_BK_PhieuChuyenKho
                 g.Redraw = True
                 ' Only moves into the first cell when rows exist.
                 If dtFind.Rows.Count > 0 Then
-                    g.StartEditing(1, 1)
+                    g.StartEditing(g.Rows.Fixed, g.Cols.Fixed)
                 End If
             Catch ex As Exception
                 Me.Close()
@@ -245,7 +245,7 @@ Public Class S01F_BK_PhieuChuyenKho
     Private Sub FormatGrid()
         Try
             SetFormatGrid(Me.g, "S01F_BK_PhieuChuyenKho.g", S01M_Kho.o, Me.lg)
-            For i As Integer = 1 To g.Cols.Count - 1
+            For i As Integer = g.Cols.Fixed To g.Cols.Count - 1
                 ' After the saved format is applied, columns 0 to 2 wide are hidden. Negative
                 ' widths stay visible.
                 If g.Cols(i).Width >= 0 And g.Cols(i).Width < 3 Then

@@ -234,8 +234,7 @@ Public Class S01F_BK_PhieuNhapKho
                 g.DataSource = dtFind
                 FormatGrid()
                 g.Redraw = True
-                ' Row 1, column 1 is the first data cell.
-                If dtFind.Rows.Count > 0 Then g.StartEditing(1, 1, Nothing)
+                If dtFind.Rows.Count > 0 Then g.StartEditing(g.Rows.Fixed, g.Cols.Fixed, Nothing)
             Catch ex As Exception
                 ' Any failure closes the form, including a failure during a later F6 search.
                 Me.Close()
@@ -280,7 +279,7 @@ Public Class S01F_BK_PhieuNhapKho
         Try
             SetFormatGrid(g, "S01F_BK_PhieuNhapKho.g", S01M_Kho.o, lg)
             Dim i As Integer
-            For i = 1 To g.Cols.Count - 1
+            For i = g.Cols.Fixed To g.Cols.Count - 1
                 ' A negative width is the default size and stays visible. Widths 0 to 2 from the
                 ' saved format mark columns to hide.
                 If g.Cols(i).Width >= 0 And g.Cols(i).Width < 3 Then

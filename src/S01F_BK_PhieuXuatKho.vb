@@ -208,9 +208,9 @@ Public Class S01F_BK_PhieuXuatKho
                 FormatGrid()
                 g.Redraw = True
                 If dtFind.Rows.Count > 0 Then
-                    ' Row 1 is the first data row below the fixed header, so this is skipped when
+                    ' The first data row lies below the fixed header, so this is skipped when
                     ' there are no rows.
-                    g.StartEditing(1, 1)
+                    g.StartEditing(g.Rows.Fixed, g.Cols.Fixed)
                 End If
             Catch ex As Exception
                 Me.Close()
@@ -259,7 +259,7 @@ Public Class S01F_BK_PhieuXuatKho
         Try
             SetFormatGrid(g, "S01F_BK_PhieuXuatKho.g", o, lg)
 
-            For i As Integer = 1 To g.Cols.Count - 1
+            For i As Integer = g.Cols.Fixed To g.Cols.Count - 1
                 ' Columns saved with a width from 0 to 2 are hidden. The default width of -1 stays
                 ' visible.
                 If g.Cols(i).Width >= 0 And g.Cols(i).Width < 3 Then g.Cols(i).Visible = False
