@@ -1,7 +1,7 @@
 Imports S01_Kho
 Imports sg_Controls
 
-''' <summary>The three lists and their filter dialogs (J12, J13).</summary>
+''' <summary>The three lists and their filter dialogs.</summary>
 Public Class ListTests
 
     Public Shared ReadOnly Lists As Type() = {GetType(S01F_BK_PhieuNhapKho), GetType(S01F_BK_PhieuXuatKho), GetType(S01F_BK_PhieuChuyenKho)}
@@ -18,7 +18,7 @@ Public Class ListTests
         Return Field(Of DataTable)(list, "dtFind")
     End Function
 
-    ''' <summary>J12: the dialog comes first with this month and blank choices; Nhận lists by the filters, Bỏ qua closes.</summary>
+    ''' <summary>The dialog comes first with this month and blank choices; Nhận lists by the filters, Bỏ qua closes.</summary>
     <Fact>
     Public Sub FilterDialogFillsTheList()
         For i As Integer = 0 To 2
@@ -66,7 +66,7 @@ Public Class ListTests
         Reset()
     End Sub
 
-    ''' <summary>J13: F2 opens the chosen voucher read-only, F3 a new one, F6 filters again, Mã phiếu narrows, F11 keeps the layout.</summary>
+    ''' <summary>F2 opens the chosen voucher read-only, F3 a new one, F6 filters again, Mã phiếu narrows, F11 keeps the layout.</summary>
     <Fact>
     Public Sub ListActions()
         For i As Integer = 0 To 2

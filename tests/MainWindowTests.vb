@@ -2,7 +2,7 @@ Imports System.Reflection
 
 Public Class MainWindowTests
 
-    ''' <summary>J1: the start makes Kho the main window, and each of its buttons opens its screen.</summary>
+    ''' <summary>The start makes Kho the main window, and each of its buttons opens its screen.</summary>
     <Fact>
     Public Sub StartShowsKhoAndEachButtonOpensItsScreen()
         Reset()

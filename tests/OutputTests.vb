@@ -3,7 +3,7 @@ Imports sg_Controls
 Imports NPOI.HSSF.UserModel
 Imports NPOI.SS.UserModel
 
-''' <summary>Prefilled vouchers (J10), import of receipt lines from Excel (J11), export of the lists (J14).</summary>
+''' <summary>Prefilled vouchers, import of receipt lines from Excel, export of the lists.</summary>
 Public Class OutputTests
 
     Private Shared Function Lines() As DataTable
@@ -16,7 +16,7 @@ Public Class OutputTests
         Return dt
     End Function
 
-    ''' <summary>J10: a receipt (NHH) or issue (XHH) made from given lines holds them, takes no new rows, and saves them.</summary>
+    ''' <summary>A receipt (NHH) or issue (XHH) made from given lines holds them, takes no new rows, and saves them.</summary>
     <Fact>
     Public Sub VoucherFromGivenLinesSavesThem()
         Dim made As Form() = {New S01F_PhieuNhapKho(Lines, New sys_ConData.sys_ConData, New sg_Sercurity.sg_Sercurity, "v", "admin"),
@@ -43,7 +43,7 @@ Public Class OutputTests
         Reset()
     End Sub
 
-    ''' <summary>J11: Import shows the panel; Browse lists the sheets; a sheet and a range add its rows with the default warehouse.</summary>
+    ''' <summary>Import shows the panel; Browse lists the sheets; a sheet and a range add its rows with the default warehouse.</summary>
     <Fact>
     Public Sub ImportAddsSheetRowsToReceipt()
         Reset()
@@ -92,7 +92,7 @@ Public Class OutputTests
         Reset()
     End Sub
 
-    ''' <summary>J14: F8 fills a copy of the list's template in BaoCao\Excels\Data; an empty list exports nothing.</summary>
+    ''' <summary>F8 fills a copy of the list's template in BaoCao\Excels\Data; an empty list exports nothing.</summary>
     <Fact>
     Public Sub ExportFillsTheTemplateCopy()
         Dim templates As String = IO.Path.Combine(Application.StartupPath, "BaoCao", "Excels")

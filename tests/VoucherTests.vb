@@ -1,13 +1,13 @@
 Imports S01_Kho
 
-''' <summary>The receipt, issue and transfer screens (J2-J9), each job through all three.</summary>
+''' <summary>The receipt, issue and transfer screens, each job through all three.</summary>
 Public Class VoucherTests
 
     Private Shared Function Counter(ByVal s As Screen, ByVal column As String) As Integer
         Return CInt(Scalar("select " & column & " from S00T_Counter where Ma=@p0", s.CounterKey))
     End Function
 
-    ''' <summary>J2: a new voucher takes its numbers from the counters, today's dates and its look-ups.</summary>
+    ''' <summary>A new voucher takes its numbers from the counters, today's dates and its look-ups.</summary>
     <Fact>
     Public Sub NewVoucherHasNumbersDatesAndLookups()
         For Each s As Screen In Screen.All
@@ -40,7 +40,7 @@ Public Class VoucherTests
         Reset()
     End Sub
 
-    ''' <summary>J3: entering lines through the grid: defaults, the look-ups, the amount rules and totals.</summary>
+    ''' <summary>Entering lines through the grid: defaults, the look-ups, the amount rules and totals.</summary>
     <Fact>
     Public Sub LineEntryFillsRowsAndTotals()
         For Each s As Screen In Screen.All
@@ -90,7 +90,7 @@ Public Class VoucherTests
         Reset()
     End Sub
 
-    ''' <summary>J4: Save lists every missing field; a good voucher is written with its counters in one go.</summary>
+    ''' <summary>Save lists every missing field; a good voucher is written with its counters in one go.</summary>
     <Fact>
     Public Sub SaveChecksThenWritesVoucherAndCounters()
         For Each s As Screen In Screen.All
@@ -136,7 +136,7 @@ Public Class VoucherTests
         v.Combo(name).aaValueCode = code
     End Sub
 
-    ''' <summary>J5: a voucher opens read-only; F2 edits it and F4 saves the change to the same rows.</summary>
+    ''' <summary>A voucher opens read-only; F2 edits it and F4 saves the change to the same rows.</summary>
     <Fact>
     Public Sub OpenReadOnlyThenEditAndSave()
         For Each s As Screen In Screen.All
@@ -176,7 +176,7 @@ Public Class VoucherTests
         Reset()
     End Sub
 
-    ''' <summary>J6: F5, once confirmed, marks the voucher and its lines cancelled and closes the screen.</summary>
+    ''' <summary>F5, once confirmed, marks the voucher and its lines cancelled and closes the screen.</summary>
     <Fact>
     Public Sub CancelMarksVoucherAndLines()
         For Each s As Screen In Screen.All
@@ -197,7 +197,7 @@ Public Class VoucherTests
         Reset()
     End Sub
 
-    ''' <summary>J7: F9 opens the report viewer with the voucher's Info, Item, Company and ThamSo.</summary>
+    ''' <summary>F9 opens the report viewer with the voucher's Info, Item, Company and ThamSo.</summary>
     <Fact>
     Public Sub PrintShowsTheVoucherTables()
         For Each s As Screen In Screen.All
@@ -220,7 +220,7 @@ Public Class VoucherTests
         Reset()
     End Sub
 
-    ''' <summary>J8: the refresh link reloads the look-ups and keeps the dates; closing a new voucher asks.</summary>
+    ''' <summary>The refresh link reloads the look-ups and keeps the dates; closing a new voucher asks.</summary>
     <Fact>
     Public Sub RefreshKeepsDatesAndCloseAsks()
         For Each s As Screen In Screen.All
@@ -249,7 +249,7 @@ Public Class VoucherTests
         Reset()
     End Sub
 
-    ''' <summary>J9: F11 keeps the grid layout under "form.g"; opening the screen applies it and hides 0-5 wide columns.</summary>
+    ''' <summary>F11 keeps the grid layout under "form.g"; opening the screen applies it and hides 0-5 wide columns.</summary>
     <Fact>
     Public Sub GridLayoutIsSavedAndApplied()
         For Each s As Screen In Screen.All
