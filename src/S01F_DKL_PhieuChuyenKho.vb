@@ -126,13 +126,13 @@ Public Class S01F_DKL_PhieuChuyenKho
             Me.cboNhomHang.aaDataSource = _dtNhom
             Me.cboNhomHang.aaSelectIndex = 0
             '
-            Dim _dt As DataTable = objDM.GetCodeName_HangHoa_NVL
-            Dim dr1 As DataRow
-            dr1 = _dt.NewRow
-            dr1("Code") = ""
-            dr1("Name") = ""
-            _dt.Rows.InsertAt(dr1, 0)
-            Me.cboMaHang.aaDataSource = _dt
+            Dim _dtHang As DataTable = objDM.GetCodeName_HangHoa_NVL
+            Dim drH As DataRow
+            drH = _dtHang.NewRow
+            drH("Code") = ""
+            drH("Name") = ""
+            _dtHang.Rows.InsertAt(drH, 0)
+            Me.cboMaHang.aaDataSource = _dtHang
             Me.cboMaHang.aaSelectIndex = 0
         Catch ex As Exception
             Throw ex

@@ -153,17 +153,17 @@ Public Class S01F_PhieuChuyenKho
             Dim dtCompany As DataTable = S01M_Kho.GetCompanyInfo(0)
 
             Dim drThamSo As DataRow
-            Dim dt As New DataTable
-            dt.Columns.Add("FormatDate")
-            dt.Columns.Add("FormatNumReport")
+            Dim dtThamSo As New DataTable
+            dtThamSo.Columns.Add("FormatDate")
+            dtThamSo.Columns.Add("FormatNumReport")
 
-            drThamSo = dt.NewRow
+            drThamSo = dtThamSo.NewRow
             drThamSo("FormatDate") = S01M_Kho.FormatDate
             drThamSo("FormatNumReport") = S01M_Kho.formatNumReport
-            dt.Rows.Add(drThamSo)
+            dtThamSo.Rows.Add(drThamSo)
 
             ' The table names Info, Item, Company and ThamSo are what the report receives.
-            dt.TableName = "ThamSo"
+            dtThamSo.TableName = "ThamSo"
             dtInfo_Report.TableName = "Info"
             dtItem_Report.TableName = "Item"
             dtCompany.TableName = "Company"
@@ -172,7 +172,7 @@ Public Class S01F_PhieuChuyenKho
             ds.Tables.Add(dtInfo_Report)
             ds.Tables.Add(dtItem_Report)
             ds.Tables.Add(dtCompany)
-            ds.Tables.Add(dt)
+            ds.Tables.Add(dtThamSo)
 
             Dim myFrm As New POSReport.frmReport(ds, Me.Name, S01M_Kho.o, lg)
             myFrm.Show()
@@ -213,16 +213,16 @@ Public Class S01F_PhieuChuyenKho
 
 
             'Ma Khach Hang
-            Dim dt1 As DataTable = objDM.GetCodeName_DoiTuong
-            cboMaKH.aaDataSource = dt1
+            Dim dtKhachHang As DataTable = objDM.GetCodeName_DoiTuong
+            cboMaKH.aaDataSource = dtKhachHang
 
             'Lay tham so dinh dang
             S01M_Kho.FormatDate = objDM.GetThamSoHeThong("FormatDate")
             S01M_Kho.formatNumReport = objDM.GetThamSoHeThong("FormatNumReport")
 
             'Ma Nhan Vien
-            Dim dt As DataTable = objDM.GetCodeName_NhanVien
-            cboMaNV.aaDataSource = dt
+            Dim dtNhanVien As DataTable = objDM.GetCodeName_NhanVien
+            cboMaNV.aaDataSource = dtNhanVien
 
             'kho Nhap
             cboKhoNhap.aaDataSource = objDM.GetCodeName_KhoHang

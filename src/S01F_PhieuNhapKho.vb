@@ -389,21 +389,21 @@ Public Class S01F_PhieuNhapKho
 
     Private Function CheckDataBeforeSave() As String
         Dim s As String = ""
-        Dim Err As Integer = 0
+        Dim iFocus As Integer = 0
         If txtID2.aaText = "" Then
             s = "Chưa nhập mã phiếu." & vbNewLine
-            Err = 1
+            iFocus = 1
         End If
 
         Dim sKyTu As String = ""
         If sys_Utility.sys_Utility.KiemTraQuyTacNhapMaChuongTrinh(txtID2.aaText, sKyTu) = False Then
             s = s & "Mã phiếu " & sKyTu & vbNewLine
-            If Err = 0 Then Err = 1
+            If iFocus = 0 Then iFocus = 1
         End If
 
         If cboMaKH.aaValueCode = "" Then
             s = s & "Chưa nhập đối tác." & vbNewLine
-            If Err = 0 Then Err = 2
+            If iFocus = 0 Then iFocus = 2
         End If
         ' A missing warehouse, empty or never set, is reported but moves no focus.
         If dtItem.Select("IsNull(MaKho,'')='' and MaHang<>''").Length > 0 Then
@@ -417,12 +417,12 @@ Public Class S01F_PhieuNhapKho
         ' 1900-01-01 is the date the pickers start with, so it is read as "not entered".
         If Format(dtpNgayHT.aaValue, "yyyyMMdd") = "19000101" Then
             s = s & "Ngày HT không được để trống." & vbNewLine
-            If Err = 0 Then Err = 3
+            If iFocus = 0 Then iFocus = 3
         End If
 
-        ' Err keeps only the first field error, which decides where focus goes. The message still
+        ' iFocus keeps only the first field error, which decides where focus goes. The message still
         ' lists every problem. An empty result means the data may be saved.
-        Select Case Err
+        Select Case iFocus
             Case 1 : txtID2.Focus()
             Case 2 : cboMaKH.Focus()
             Case 3 : dtpNgayHT.Focus()

@@ -55,21 +55,21 @@ Partial Public Class S01M_Kho
     ''' Matches open forms by Name, ignoring case. If one is found, that open form is maximized and
     ''' focused, and the instance passed in is never shown.
     ''' </summary>
-    Public Shared Sub CheckFormIsLoad(ByVal FormName As Form)
+    Public Shared Sub CheckFormIsLoad(ByVal frm As Form)
         Dim i As Integer
-        Dim a As Integer
-        a = 0
+        Dim isLoad As Integer
+        isLoad = 0
         For i = Application.OpenForms.Count - 1 To 0 Step -1
-            If String.Compare(Application.OpenForms.Item(i).Name.ToString.ToUpper, FormName.Name.ToString.ToUpper) = 0 Then
-                a = 1
+            If String.Compare(Application.OpenForms.Item(i).Name.ToUpper, frm.Name.ToUpper) = 0 Then
+                isLoad = 1
                 Application.OpenForms.Item(i).WindowState = FormWindowState.Maximized
                 Application.OpenForms.Item(i).Focus()
                 Exit For
             End If
         Next
-        If a = 0 Then
-            FormName.Text = FormName.Text.ToUpper
-            FormName.Show()
+        If isLoad = 0 Then
+            frm.Text = frm.Text.ToUpper
+            frm.Show()
         End If
         '--------------------------------------------------------------------------------------------
     End Sub
