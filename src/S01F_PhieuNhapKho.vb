@@ -903,7 +903,7 @@ Public Class S01F_PhieuNhapKho
             Dim exExcel As New sys_ExportExcel.sys_ExportExcel
             Dim DocTuViTri As String = "" : Dim DocDenViTri As String = "" : Dim ExcelRange As String
 
-            If cboSheet.aaValueCode.ToString.Trim().Length = 0 Then
+            If cboSheet.aaValueCode.Trim().Length = 0 Then
                 MessageBox.Show("Bạn chưa chọn sheet Excel cần import.", "Thong Bao", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
             End If
